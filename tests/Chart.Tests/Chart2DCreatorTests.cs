@@ -1,0 +1,30 @@
+using System.Drawing;
+using Chart;
+using Chart2D;
+using Xunit;
+
+public class Chart2DCreatorTests
+{
+    [Fact]
+    public void CreateContourPaintsEachCellInItsColorBarBandAndLeavesLowCellsTransparent()
+    {
+        var bar = new ColorBar { Minimum = -80, Maximum = -20, ColorCount = 7 };
+        // A 3 by 3 grid drawn at 3 by 3 pixels puts each pixel exactly on one cell.
+        var values = new double?[,] { { -20, -35, -50 }, { -61, -80, -99 }, { -44, -99.5, -27 } };
+        using (var img = (Bitmap)Chart2DCreator.CreateContour(bar, 3, 3, values, false, 0, 0))
+        {
+            for (int x = 0; x < 3; x++)
+                for (int y = 0; y < 3; y++)
+                {
+                    var px = img.GetPixel(x, y);
+                    if (values[x, y] < -98)
+                        Assert.Equal(0, px.A);
+                    else
+                        Assert.Equal(bar.GetColor(values[x, y].Value).ToArgb(), px.ToArgb());
+                }
+        }
+        // Band snapping: -35 lies between the bands of -30 and -40 and takes the one above it.
+        Assert.Equal(bar.GetColor(-30), bar.GetColor(-35));
+        Assert.NotEqual(bar.GetColor(-40), bar.GetColor(-35));
+    }
+}
