@@ -9,7 +9,7 @@ log=$(mktemp)
 export MONO_IOMAP=all
 xvfb-run -a mono "$runner" tests/*/bin/Release/net48/*.Tests.dll -noshadow -parallel none 2>&1 | tee "$log"
 rc=${PIPESTATUS[0]}
-awk '/Total: [0-9]+, Errors/ && !/GRAND TOTAL/ { gsub(/,/, ""); for (i = 1; i <= NF; i++) v[$i] = $(i + 1);
+awk '/Total: +[0-9]+, Errors/ && !/GRAND TOTAL/ { gsub(/,/, ""); for (i = 1; i <= NF; i++) v[$i] = $(i + 1);
        t += v["Total:"]; e += v["Errors:"]; f += v["Failed:"]; s += v["Skipped:"] }
      END { printf "%d passed, %d failed, %d skipped\n", t - f - s, f + e, s; exit (t == 0) }' "$log" || rc=1
 rm -f "$log"

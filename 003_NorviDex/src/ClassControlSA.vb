@@ -1188,15 +1188,13 @@ Public Class ClassControlSA
         Try
             If LiveMode Then
                 ExecCommand(SaDef.GETTRACE)
-                ' In both modes Trace gets one element more than the point count, and the last
-                ' element is left 0.
-                ReDim Trace(Me.traceData.Length)
+                ReDim Trace(Me.traceData.Length - 1)
                 Array.Copy(Me.traceData, Trace, Me.traceData.Length)
 
             Else
                 Dim MaxTPoint As Integer = CInt(Me.saParameter.TracePoint)
                 Dim RndWork As New Random()
-                ReDim Trace(MaxTPoint)
+                ReDim Trace(MaxTPoint - 1)
                 For i As Integer = 0 To (MaxTPoint - 1)
                     ' Simulated points lie between reference - 100 and the reference, rounded to 2
                     ' decimals.

@@ -151,17 +151,17 @@ Public Class ControlSaAddress
         If Not IsNothing(SaDefine) Then
             ' Inteface is tested as bit flags; a type whose bit is clear gets its radio button
             ' disabled, though not unchecked.
-            If (SaDefine.Inteface And InterfaceType.GPIB) > 0 Then
+            If (SaDefine.Inteface And ClassSaDefine.InterfaceMode.GPIB) > 0 Then
                 Me.RbGpib.Enabled = True
             Else
                 Me.RbGpib.Enabled = False
             End If
-            If (SaDefine.Inteface And InterfaceType.LAN) > 0 Then
+            If (SaDefine.Inteface And ClassSaDefine.InterfaceMode.LAN) > 0 Then
                 Me.RbLan.Enabled = True
             Else
                 Me.RbLan.Enabled = False
             End If
-            If (SaDefine.Inteface And InterfaceType.USB) > 0 Then
+            If (SaDefine.Inteface And ClassSaDefine.InterfaceMode.USB) > 0 Then
                 Me.RbUSB.Enabled = True
             Else
                 Me.RbUSB.Enabled = False

@@ -59,7 +59,7 @@ Public Class ControlSaCondFreq
         ComboMeasMode_SelectedIndexChanged(ComboMeasMode, New System.EventArgs)
     End Sub
     ''' <summary>測定条件の入力値チェック</summary>
-    Private Function CheckInput(InCtrl As NumericUpDown, Name As String) As String
+    Friend Shared Function CheckInput(InCtrl As NumericUpDown, Name As String) As String
         If InCtrl.Text = "" Then Return Name & My.Resources.Message.IsEmpty
         If Not IsNumeric(InCtrl.Text) Then Return Name & My.Resources.Message.IsNotNumeric
         If InCtrl.Value < InCtrl.Minimum Then Return Name & My.Resources.Message.IsLessMinVal

@@ -194,8 +194,8 @@ Public Class DriverBase
                 readString = readString.Replace(vbCr, " ")
                 readString = readString.TrimEnd()
                 ' Only a leading quote is removed. A reply of "ABC" in quotes becomes ABC followed
-                ' by a quote.
-                If readString.First = """"c Then
+                ' by a quote. An empty reply stays empty.
+                If readString.StartsWith("""") Then
                     readString = Mid(readString, 2)
                 End If
             Catch e As Exception
@@ -277,7 +277,7 @@ Public Class DriverBase
             Write(queryCmd)
             Read(QueryStr)
             ' Check read string.
-            If Asc(Right(QueryStr, 1)) < 16 Then
+            If QueryStr <> "" AndAlso Asc(Right(QueryStr, 1)) < 16 Then
                 QueryStr = Left(QueryStr, Len(QueryStr) - 1)
             End If
         Catch e As Exception

@@ -10,10 +10,10 @@ Partial Friend Class Form1
     Private Sub Button2_Click(sender As Object, e As EventArgs) Handles btn1.Click
         ' An empty label means no analyzer has been chosen yet, so Form2 keeps its own selection.
         If LabelSaName.Text <> String.Empty Then
-            Form2.cbSelectSA.Text = LabelSaName.Text
+            FormSaAddress.cbSelectSA.Text = LabelSaName.Text
         End If
-        Form2.ShowDialog(Me)
-        If Form2.DialogResult = Windows.Forms.DialogResult.OK Then
+        FormSaAddress.ShowDialog(Me)
+        If FormSaAddress.DialogResult = Windows.Forms.DialogResult.OK Then
             LabelSaName.Text = ContSA.SaName
             ControlSaCondFreq1.SaDef = ContSA.SaDef
             ControlSaCondFreq1.SaCond = ContSA.SaCond
@@ -26,8 +26,8 @@ Partial Friend Class Form1
         ' The dialog starts from the control's current conditions, and the control is refreshed
         ' from ContSA only on OK.
         ContSA.SaCond = ControlSaCondFreq1.SaCond
-        Form3.ShowDialog()
-        If Form3.DialogResult = Windows.Forms.DialogResult.OK Then
+        FormSaParam.ShowDialog()
+        If FormSaParam.DialogResult = Windows.Forms.DialogResult.OK Then
             ControlSaCondFreq1.SaCond = ContSA.SaCond
         End If
     End Sub

@@ -21,12 +21,12 @@ Public Class SaContUtil
             ' the previous arrays stay in place.
             Try
                 Dim saDefPathArray As String() = System.IO.Directory.GetFiles(value, "*.sa?")
-                ' Only definitions whose Version does not exceed this assembly's build number are
-                ' kept.
+                ' Only definitions that were read (they have a Name) and whose Version does not
+                ' exceed this assembly's build number are kept.
                 SaDefineArray = Array.FindAll(Of ClassSaDefine)(
                     Array.ConvertAll(Of String, ClassSaDefine)(saDefPathArray,
                     Function(filePath As String) New ClassSaDefine(filePath)),
-                    Function(saDef As ClassSaDefine) saDef.Version <= AssemblyVersion.Build)
+                    Function(saDef As ClassSaDefine) saDef.Name IsNot Nothing AndAlso saDef.Version <= AssemblyVersion.Build)
                 ' Names are built from the filtered array, so SaNameArray(i) always pairs with
                 ' SaDefineArray(i). The Current properties rely on this pairing.
                 SaNameArray = Array.ConvertAll(Of ClassSaDefine, String)(SaDefineArray,

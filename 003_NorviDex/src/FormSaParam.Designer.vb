@@ -1,5 +1,5 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
-Partial Class Form3
+Partial Class FormSaParam
     Inherits System.Windows.Forms.Form
 
     'Form は dispose をオーバーライドしてコンポーネントの一覧をクリーンアップします。

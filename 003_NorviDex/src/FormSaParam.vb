@@ -1,8 +1,8 @@
-Partial Friend Class Form3
+Partial Friend Class FormSaParam
     Private Sub Form3_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        LabelSaName.Text = NorviDex.Form1.ContSA.SaName
-        ControlSaCondition1.SaDef = NorviDex.Form1.ContSA.SaDef
-        ControlSaCondition1.SaCond = NorviDex.Form1.ContSA.SaCond
+        LabelSaName.Text = FormSaContLib.ContSA.SaName
+        ControlSaCondition1.SaDef = FormSaContLib.ContSA.SaDef
+        ControlSaCondition1.SaCond = FormSaContLib.ContSA.SaCond
 
         ' Fits the form to the condition control plus room for the label and buttons, e.g. 592 +
         ' 130 = 722.
@@ -14,7 +14,7 @@ Partial Friend Class Form3
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
         ' On an exception DialogResult stays unset, so the dialog remains open.
         Try
-            NorviDex.Form1.ContSA.SaCond = ControlSaCondition1.SaCond            '手動で外すとフォームにはフォーカスがないのでデータは抜けない
+            FormSaContLib.ContSA.SaCond = ControlSaCondition1.SaCond            '手動で外すとフォームにはフォーカスがないのでデータは抜けない
 
             Me.DialogResult = System.Windows.Forms.DialogResult.OK
         Catch ex As Exception

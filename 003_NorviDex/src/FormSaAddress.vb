@@ -4,7 +4,7 @@ Imports System.Reflection
 Imports System.IO
 Imports System.Windows.Forms
 
-Partial Friend Class Form2
+Partial Friend Class FormSaAddress
 
     Private Const FindDirName As String = "SaDefine"
 
@@ -67,14 +67,14 @@ Partial Friend Class Form2
         ControlSaAddress1.Enabled = False
         Application.DoEvents()
 
-        NorviDex.Form1.ContSA.SaName = cbSelectSA.Text
+        FormSaContLib.ContSA.SaName = cbSelectSA.Text
 
         ' ContSA may not keep the requested name; the address control stays disabled unless it
         ' did.
-        If Form1.ContSA.SaName = cbSelectSA.Text Then
+        If FormSaContLib.ContSA.SaName = cbSelectSA.Text Then
 
-            ControlSaAddress1.SaDef = Form1.ContSA.SaDef
-            ControlSaAddress1.SaCond = Form1.ContSA.SaCond
+            ControlSaAddress1.SaDef = FormSaContLib.ContSA.SaDef
+            ControlSaAddress1.SaCond = FormSaContLib.ContSA.SaCond
             ControlSaAddress1.Enabled = True
 
         End If
@@ -90,7 +90,10 @@ Partial Friend Class Form2
     End Sub
 
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
-        Form1.ContSA.SaCond = ControlSaAddress1.SaCond
+        Dim cond As ClassSaParameter = ControlSaAddress1.SaCond
+        ' An empty or invalid address leaves Addr "" after its message; the dialog stays open.
+        If cond Is Nothing OrElse cond.Addr = "" Then Return
+        FormSaContLib.ContSA.SaCond = cond
         Me.DialogResult = System.Windows.Forms.DialogResult.OK
 
     End Sub

@@ -1,5 +1,5 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
-Partial Class Form2
+Partial Class FormSaAddress
     Inherits System.Windows.Forms.Form
 
     'Form は dispose をオーバーライドしてコンポーネントの一覧をクリーンアップします。
