@@ -228,7 +228,7 @@ Public Class ClassDrawNoiseContur
 
         ' This local scale shadows the field, so the ChartScale property never sees the limits or
         ' colours set here.
-        Dim ColorScaleTest As Chart.IChartScale = New ChartEMC.ColorScale()
+        Dim ColorScaleTest As Chart.IChartScale = New Chart.ColorBar()
         ColorScaleTest.Maximum = upperLimit
         ColorScaleTest.Minimum = lowerLimit
         ' Changes zD in place, so it has to run before CreateContour.
@@ -497,7 +497,7 @@ Public Class ClassDrawNoiseContur
         Dim nYHigh As Integer = (nYCount - 1) * pointPixel
 
 
-        Dim ColorScaleTest As Chart.IChartScale = New ChartEMC.ColorScale()
+        Dim ColorScaleTest As Chart.IChartScale = New Chart.ColorBar()
         ColorScaleTest.Maximum = upperLimit
         ColorScaleTest.Minimum = lowerLimit
         If Gradient = True Then

@@ -25,6 +25,13 @@ Imports System.Drawing
         Photo                   ' 写真データ
         JigArea                 ' Jig範囲
         JigPoint                ' Jig回転中心
+        InOut                   ' 測定・除外範囲
+        Complete                ' 全面
+        Any                     ' 任意
+        Points                  ' 測定ポイント列
+        D3                      ' 3D
+        ModeMF                  ' MF
+        CONT_MODE               ' 連続
     End Enum
 
     ' サイズを測定するときの動作モード

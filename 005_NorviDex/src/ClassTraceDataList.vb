@@ -106,7 +106,7 @@ Public Class ClassTraceDataList
     ''' <summary>
     ''' 指定されたインデックスに対するトレース配列を返す
     ''' </summary>
-    Default Public ReadOnly Property TraceData(d As Integer, x As Integer, y As Integer) As Double()
+    Public ReadOnly Property TraceData(d As Integer, x As Integer, y As Integer) As Double()
         Get
             Try
                 ' This returns Nothing for an empty position or an index outside the arrays.
@@ -269,7 +269,7 @@ Public Class ClassTraceDataList
     ''' <summary>
     ''' インスタンス変数(Data)を返す
     ''' </summary>
-    Public ReadOnly Property Item() As ClassTraceData()(,)
+    Public ReadOnly Property DItem() As ClassTraceData()(,)
         Get
             ' This returns the internal arrays, so changes made by the caller act on this
             ' instance.
@@ -299,7 +299,7 @@ Public Class ClassTraceDataList
     ''' 指定されたインデックスのClassTraceData値を配列で返す
     ''' </summary>
     ''' <param name="IndexOfDirection">指定するインデックス</param>
-    Public ReadOnly Property Item(IndexOfDirection As Integer) As ClassTraceData(,)
+    Default Public ReadOnly Property Item(IndexOfDirection As Integer) As ClassTraceData(,)
         Get
             Return Data(IndexOfDirection)
         End Get
@@ -311,7 +311,7 @@ Public Class ClassTraceDataList
     ''' <param name="IndexOfDirection">指定する角度(方向)ののインデックス</param>
     ''' <param name="IndexOfX">指定するX軸方向のインデックス</param>
     ''' <param name="IndexOfY">指定するY軸方向のインデックス</param>
-    Public ReadOnly Property Item(IndexOfDirection As Integer, IndexOfX As Integer, IndexOfY As Integer) As ClassTraceData
+    Default Public ReadOnly Property Item(IndexOfDirection As Integer, IndexOfX As Integer, IndexOfY As Integer) As ClassTraceData
         Get
             Return Data(IndexOfDirection)(IndexOfX, IndexOfY)
         End Get

@@ -1,9 +1,6 @@
 #define Check
 using System.Drawing;
 using System.Windows;
-using Swt = Util.Time;
-using Frq = Util.Freq;
-using Lvl = Util.Level;
 using Pnt = System.Drawing.Point;
 using Siz = System.Drawing.Size;
 using Rct = System.Drawing.RectangleF;
@@ -14,6 +11,10 @@ using System.Linq;
 
 namespace SaDisplayLib
 {
+    using Swt = Util.Time;
+    using Frq = Util.Freq;
+    using Lvl = Util.Level;
+
     /// <summary>
     /// Draws the two-row settings header: Att/Ref, SWT on the second row, then RBW/VBW.
     /// </summary>

@@ -1,4 +1,5 @@
 using LogScaleLib;
+using NorviDex;
 using System;
 using System.Collections.Generic;
 using System.Drawing;
@@ -553,7 +554,7 @@ namespace SaDisplayLib
             {
                 DrawAxisXLog(g, s, startHz, stopHz);
                 startHz0 = startHz;
-                StopHz0 = startHz;
+                StopHz0 = stopHz;
             }
             if (BuiltContextMenu.Zone.Checked)
             {
@@ -770,7 +771,7 @@ namespace SaDisplayLib
                 {
                     if (form.ShowDialog(this) == true)
                     {
-                        SetFreqAxis(form.Value, stopHz);
+                        SetFreqAxis(form.Hz, stopHz);
                         OnChanged(new SaDisplayEventArgs(startHz, stopHz, startIndex, stopIndex));
                         Refresh();
                     }
@@ -782,7 +783,7 @@ namespace SaDisplayLib
                 {
                     if (form.ShowDialog(this) == true)
                     {
-                        SetFreqAxis(startHz, form.Value);
+                        SetFreqAxis(startHz, form.Hz);
                         OnChanged(new SaDisplayEventArgs(startHz, stopHz, startIndex, stopIndex));
                         Refresh();
                     }
