@@ -13,7 +13,7 @@ Public Class ClassDrawNoiseContur
     Private Const BlankValue As Double = -998
     Private Const ErrorValue As Double = -999
 
-    Private ColorScaleTest As Chart.IChartScale = New ChartEMC.ColorScale
+    Private ColorScaleTest As Chart.IChartScale = New Chart.ColorBar
     Public ReadOnly Property ChartScale() As Chart.IChartScale
         Get
             Return ColorScaleTest

@@ -96,9 +96,9 @@ Public Class ClassDrawNoiseSurface
                     For y = 0 To countY - 1
                         For x = 0 To countX - 1
                             total = ErrorValue
-                            For i As Integer = 0 To j - 1
+                            For i As Integer = 0 To drawinData.MeasData.CountD - 1
                                 Dim val As Double = drawinData.MeasData.MaxLevel(i, x, y)
-                                If (Not CheckBlank(total)) Then
+                                If (Not CheckBlank(val)) Then
                                     total = ErrorValue
                                     Exit For
                                 Else
@@ -113,7 +113,7 @@ Public Class ClassDrawNoiseSurface
                     For y = 0 To countY - 1
                         For x = 0 To countX - 1
                             total = 0.0
-                            For i As Integer = 0 To j - 1
+                            For i As Integer = 0 To drawinData.MeasData.CountD - 1
                                 Dim val As Double = drawinData.MeasData.MaxLevel(i, x, y)
                                 If (Not CheckBlank(val)) Then
                                     total = ErrorValue
@@ -125,7 +125,7 @@ Public Class ClassDrawNoiseSurface
                                     total += Math.Pow(10, val / 10)
                                 End If
                             Next
-                            If (CheckBlank(total)) Then dataZ.Add(total + CInt(ClassAppData.UnitOfNois))
+                            If (CheckBlank(total)) Then dataZ.Add(10 * Math.Log10(total) + CInt(ClassAppData.UnitOfNois))
                         Next
                     Next
             End Select
@@ -211,9 +211,9 @@ Public Class ClassDrawNoiseSurface
                     For y = 0 To countY - 1
                         For x = 0 To countX - 1
                             total = ErrorValue
-                            For i As Integer = 0 To j - 1
+                            For i As Integer = 0 To drawinData.MeasData.CountD - 1
                                 Dim val As Double = drawinData.MeasData.MaxLevel(i, x, y)
-                                If (Not CheckBlank(total)) Then
+                                If (Not CheckBlank(val)) Then
                                     total = ErrorValue
                                     Exit For
                                 Else
@@ -234,7 +234,7 @@ Public Class ClassDrawNoiseSurface
                     For y = 0 To countY - 1
                         For x = 0 To countX - 1
                             total = 0.0
-                            For i As Integer = 0 To j - 1
+                            For i As Integer = 0 To drawinData.MeasData.CountD - 1
                                 Dim val As Double = drawinData.MeasData.MaxLevel(i, x, y)
                                 If (Not CheckBlank(val)) Then
                                     total = ErrorValue
@@ -418,7 +418,7 @@ Public Class ClassDrawNoiseSurface
                             ' Starts from the smallest Double so the first angle always wins
                             ' Math.Max.
                             total = Double.MinValue
-                            For i As Integer = 0 To j - 1
+                            For i As Integer = 0 To drawinData.MeasData.CountD - 1
                                 total = Math.Max(total, drawinData.MeasData.MaxLevel(i, x, y))
                             Next
 
@@ -430,7 +430,7 @@ Public Class ClassDrawNoiseSurface
                         For x = 0 To xSize - 1
 
                             total = 0.0
-                            For i As Integer = 0 To j - 1
+                            For i As Integer = 0 To drawinData.MeasData.CountD - 1
                                 total += Math.Pow(10, drawinData.MeasData.MaxLevel(i, x, y) / 10)
                             Next
 

@@ -61,8 +61,8 @@ Public Class FormAllSpectrum
 
     Public Sub SetUnit(ByVal value As NoiseUnitType)
         Select Case value
-            Case NoiseUnitType.W
-                Me.spectrumGraph.LevelUnit = SaDisplayLib.LevelUnitType.W
+            Case NoiseUnitType.dBm
+                Me.spectrumGraph.LevelUnit = SaDisplayLib.LevelUnitType.dBm
             Case NoiseUnitType.dBuV
                 Me.spectrumGraph.LevelUnit = SaDisplayLib.LevelUnitType.dBuV
         End Select

@@ -176,7 +176,7 @@ Public Class PDFOut
         Dim Pw As Single = PointX(Xmm + Wmm)
         Dim Ph As Single = PointY(Ymm)
         Dim d As New Rectangle(Px, Py, Pw, Ph) With {
-            .BorderColor = LineColor,
+            .BorderColor = New BaseColor(LineColor),
             .Border = 15,
             .BorderWidth = LineWidth
         }
@@ -189,7 +189,7 @@ Public Class PDFOut
         Dim d = PdfWriter.DirectContent
         d.MoveTo(PointX(XSmm), PointY(YSmm))
         d.SetLineWidth(LineWidth)
-        d.SetColorStroke(LineColor)
+        d.SetColorStroke(New BaseColor(LineColor))
         d.LineTo(PointX(XEmm), PointY(YEmm))
         d.Stroke()
     End Sub
@@ -197,7 +197,7 @@ Public Class PDFOut
         Dim d = PdfWriter.DirectContent
         d.MoveTo(PointX(XSmm), PointY(YSmm))
         d.SetLineWidth(LineWidth)
-        d.SetColorStroke(LineColor)
+        d.SetColorStroke(New BaseColor(LineColor))
         ' Styl alternates dash and gap lengths in points, starting at phase 0.
         d.SetLineDash(Styl, 0)
         d.LineTo(PointX(XEmm), PointY(YEmm))
@@ -246,7 +246,7 @@ Public Class PDFOut
         Dim bFont As BaseFont = BaseFont.CreateFont("c:\windows\fonts\" & FontPath, "Identity-H", False)
         Dim fret As New Font(bFont, fSize)
         fret.SetStyle(fStyle)
-        fret.Color = fColor
+        fret.Color = New BaseColor(fColor)
         Return fret
     End Function
     <CLSCompliant(False)>
@@ -268,7 +268,8 @@ Public Class PDFOut
 
     Public Sub DrawSetImage(ByVal ImgDat As System.Drawing.Image, ByVal Xmm As Single, ByVal Ymm As Single, ByVal Wmm As Single, ByVal Hmm As Single)
 
-        Dim img As Image = Image.GetInstance(ImgDat, Drawing.Imaging.ImageFormat.Bmp)
+        Dim bytes As New MemoryStream : ImgDat.Save(bytes, Drawing.Imaging.ImageFormat.Bmp)
+        Dim img As Image = Image.GetInstance(bytes.ToArray())
         ' Example: Wmm 25.4, DpiX 96 and a 480 px wide image give 1 * 96 * 50 / 480 = 10 percent.
         Dim fx As Single = CType(Wmm / 25.4 * img.DpiX * 50 / ImgDat.Width, Single)
         Dim fy As Single = CType(Hmm / 25.4 * img.DpiY * 50 / ImgDat.Height, Single)

@@ -39,5 +39,8 @@ Public Class UcDataHeader
     End Sub
 
     Private Sub HandleEvent(s As Object, e As EventArgs) Handles tbComment.Click, lblComment.Click
+        Using f As New FormComment(tbComment.Text)
+            If f.ShowDialog(Me) = DialogResult.OK Then tbComment.Text = f.GetComment()
+        End Using
     End Sub
 End Class
