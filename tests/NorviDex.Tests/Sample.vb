@@ -56,7 +56,9 @@ Public Module Sample
                                    Dim dialog = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Modal)
                                    If dialog Is Nothing Then Return
                                    timer.Stop()
-                                   seen = dialog.Text & "|" & String.Join("|", All(dialog).Select(Function(c) c.Text))
+                                   ' Mono's message box draws its text itself and keeps it in a field.
+                                   Dim message = dialog.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)?.GetValue(dialog)
+                                   seen = dialog.Text & "|" & CStr(message) & "|" & String.Join("|", All(dialog).Select(Function(c) c.Text))
                                    answerIt(dialog)
                                End Sub
         timer.Start()
