@@ -19,7 +19,7 @@ Public Module Sample
             Using g = Graphics.FromImage(.Photo.Image)
                 g.Clear(Color.DarkGreen)
             End Using
-            .Band = New ClassSaParameter With {.FreqStart = "30", .FreqStop = "230", .TracePoint = "21", .AttDb = "10", .ReferenceLevelDbm = "0",
+            .Band = New ClassSaParameter With {.SaName = "Stand-in SA", .FreqStart = "30", .FreqStop = "230", .TracePoint = "21", .AttDb = "10", .ReferenceLevelDbm = "0",
                 .SweepTimeS = "100", .Rbw = "120", .Vbw = "300", .SweepCount = "1", .MeasMode = 0}
         End With
         d.TraceData = New ClassTraceDataList(2, 6, 5, 21)
@@ -48,23 +48,28 @@ Public Module Sample
         Loop While watch.ElapsedMilliseconds < ms
     End Sub
 
-    ''' <summary>Runs action; the first modal window it opens is handed to answer, which must close it.</summary>
-    Public Function Answer(action As Action, answerIt As Action(Of Form)) As String
-        Dim seen As String = Nothing
+    ''' <summary>
+    ''' Runs action; each modal window it opens in turn is handed to the next of answers, which must
+    ''' close it. Returns what each window showed.
+    ''' </summary>
+    Public Function Answer(action As Action, ParamArray answers() As Action(Of Form)) As String
+        Dim seen As New List(Of String)
+        Dim handled As New HashSet(Of Form)
         Dim timer As New Timer With {.Interval = 50}
         AddHandler timer.Tick, Sub()
-                                   Dim dialog = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Modal)
+                                   Dim dialog = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Modal AndAlso Not handled.Contains(f))
                                    If dialog Is Nothing Then Return
-                                   timer.Stop()
+                                   handled.Add(dialog)
                                    ' Mono's message box draws its text itself and keeps it in a field.
                                    Dim message = dialog.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)?.GetValue(dialog)
-                                   seen = dialog.Text & "|" & CStr(message) & "|" & String.Join("|", All(dialog).Select(Function(c) c.Text))
-                                   answerIt(dialog)
+                                   seen.Add(dialog.Text & "|" & CStr(message) & "|" & String.Join("|", All(dialog).Select(Function(c) c.Text)))
+                                   If seen.Count >= answers.Length Then timer.Stop()
+                                   answers(seen.Count - 1)(dialog)
                                End Sub
         timer.Start()
         action()
         timer.Dispose()
-        Return seen
+        Return String.Join("||", seen)
     End Function
 
     Public Function All(c As Control) As IEnumerable(Of Control)

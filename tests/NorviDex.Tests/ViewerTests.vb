@@ -180,6 +180,17 @@ Public Class ViewerTests
         Assert.Contains(GetType(FormDisplayConfigEasy), open)
         Dim view3D = Application.OpenForms.OfType(Of Form3D)().Single()
         Assert.NotNull(All(view3D).OfType(Of PictureBoxEx)().Single().GetPictInfo(Pict.ImageLayer.NoiseGraph).Image)
+        ' The PDF report: a file is chosen, the report written and its completion told.
+        Dim pdf As String = Path.Combine(Path.GetTempPath(), "report-test.pdf")
+        File.Delete(pdf)
+        Dim shown = Answer(AddressOf viewer.MenuReportOutput.PerformClick,
+                           Sub(d)
+                               All(d).OfType(Of ComboBox)().First(Function(c) c.Visible AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = pdf
+                               All(d).OfType(Of Button)().First(Function(b) b.Text.Contains("Save")).PerformClick()
+                           End Sub,
+                           Sub(d) d.Close())
+        Assert.Contains(My.Resources.MyStrings.MsgPDFComplete, shown)
+        Assert.StartsWith("%PDF", File.ReadAllText(pdf))
         viewer.MenuClose.PerformClick()
         Assert.Null(ClassAppData.ListOfData)
         Assert.False(viewer.MenuSave.Enabled)
