@@ -81,36 +81,38 @@ Namespace Global.Pictbox
             Invalidate()
         End Sub
 
-        Public Sub SetPictEnabled(layer As Integer, enabled As Boolean)
+        Private Sub Change(layer As Integer, edit As Func(Of PictureInfo, PictureInfo))
             If Not layers.ContainsKey(layer) Then Return
-            Dim info As PictureInfo = layers(layer)
-            info.Enabled = enabled
-            layers(layer) = info
+            layers(layer) = edit(layers(layer))
             Invalidate()
+        End Sub
+
+        Public Sub SetPictEnabled(layer As Integer, enabled As Boolean)
+            Change(layer, Function(info)
+                              info.Enabled = enabled
+                              Return info
+                          End Function)
         End Sub
 
         Public Sub SetPictImage(layer As Integer, image As Image)
-            If Not layers.ContainsKey(layer) Then Return
-            Dim info As PictureInfo = layers(layer)
-            info.Image = image
-            layers(layer) = info
-            Invalidate()
+            Change(layer, Function(info)
+                              info.Image = image
+                              Return info
+                          End Function)
         End Sub
 
         Public Sub SetPictPos(layer As Integer, pos As PointF)
-            If Not layers.ContainsKey(layer) Then Return
-            Dim info As PictureInfo = layers(layer)
-            info.Pos = pos
-            layers(layer) = info
-            Invalidate()
+            Change(layer, Function(info)
+                              info.Pos = pos
+                              Return info
+                          End Function)
         End Sub
 
         Public Sub SetPictSize(layer As Integer, size As SizeF)
-            If Not layers.ContainsKey(layer) Then Return
-            Dim info As PictureInfo = layers(layer)
-            info.pSize = size
-            layers(layer) = info
-            Invalidate()
+            Change(layer, Function(info)
+                              info.pSize = size
+                              Return info
+                          End Function)
         End Sub
 
         ''' <summary>Pixels per user unit.</summary>
