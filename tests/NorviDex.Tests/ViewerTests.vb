@@ -90,6 +90,15 @@ Public Class ViewerTests
         viewer.UcDataDisplay1.CmbNoiseImageType.SelectedIndex = Pict.NoisemapType.Gradation
         ' Gradation draws between grid points: 5 by 4 spans of 66 pixels.
         Assert.Equal(New Size(5 * 66, 4 * 66), pct0.GetPictInfo(Pict.ImageLayer.NoiseGraph).Image.Size)
+        ' The maximum edited on the keypad takes the bar off Auto and redraws.
+        Dim before = MapPixels(pct0)
+        Answer(Sub() Raise(viewer.UcGradientBarToolSet1.txtMax, "OnClick", EventArgs.Empty),
+               Sub(d)
+                   All(d).Single(Function(c) c.Name = "txtValue").Text = "-25"
+                   All(d).OfType(Of Button)().Single(Function(b) b.Name = "btnEnter").PerformClick()
+               End Sub)
+        Assert.Equal(-25.0, viewer.UcGradientBarToolSet1.MaximumValue)
+        Assert.NotEqual(before, MapPixels(pct0))
         ' Auto takes the range of the direction peaks: -60 to -30 dBm.
         viewer.UcGradientBarToolSet1.Checked = True
         viewer.Redraw()
@@ -178,6 +187,11 @@ Public Class ViewerTests
         Assert.Contains(GetType(FormAllSpectrum), open)
         Assert.Contains(GetType(Form3D), open)
         Assert.Contains(GetType(FormDisplayConfigEasy), open)
+        ' A zone chosen on the all-spectrum window searches the peaks as the main spectrum's does.
+        Dim spectrum = All(Application.OpenForms.OfType(Of FormAllSpectrum)().Single()).OfType(Of SaDisplayLib.TraceGraph)().Single()
+        Raise(spectrum, "OnChanged", New SaDisplayLib.SaDisplayEventArgs(50000000, 90000000, 2, 6))
+        Assert.Equal({2, 6}, {viewer.UcSaDisplay1.SearchIndexS, viewer.UcSaDisplay1.SearchIndexE})
+        Assert.Equal(4, ClassAppData.ListOfData(0).TraceData.PeakIndex(0, 3, 2))
         Dim view3D = Application.OpenForms.OfType(Of Form3D)().Single()
         Assert.NotNull(All(view3D).OfType(Of PictureBoxEx)().Single().GetPictInfo(Pict.ImageLayer.NoiseGraph).Image)
         ' The PDF report: a file is chosen, the report written and its completion told.
