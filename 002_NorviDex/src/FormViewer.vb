@@ -104,9 +104,9 @@ Public Class FormViewer
         OpFileName = path
         UcDataHeader1.SetMeasInfo(data.MeasInfo)
         UcSaDisplay1.SetBand(data.Settings.Band)
-        UcDataDisplay1.SetData()
         allSpectrum?.SetData(data)
-        Redraw()
+        ' SetData selects the first shown direction, and that selection draws everything.
+        UcDataDisplay1.SetData()
         UpdateMenus()
         Return True
     End Function
@@ -243,7 +243,9 @@ Public Class FormViewer
     End Sub
 
     Private Sub CmbDirection_SelectedIndexChanged(sender As Object, e As EventArgs)
-        UcDataDisplay1.DrawNoise()
+        ' Emptying the list (a new or closed data file) selects nothing; there is nothing to draw yet.
+        If UcDataDisplay1.CmbDirection.SelectedIndex < 0 Then Return
+        Redraw()
         allSpectrum?.SetProbeAngle(UcDataDisplay1.AngleIndex)
     End Sub
 

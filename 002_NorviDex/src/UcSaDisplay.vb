@@ -52,13 +52,10 @@ Public Class UcSaDisplay
         SearchIndexE = If(band Is Nothing, 0, CInt(band.TracePoint) - 1)
     End Sub
 
-    Public Property LevelUnit As NoiseUnitType
-        Get
-            Return CType(Graph.LevelUnit, NoiseUnitType)
-        End Get
+    ''' <summary>The unit of the level axis; the trace is drawn again by the next ShowTrace.</summary>
+    Public WriteOnly Property LevelUnit As NoiseUnitType
         Set(value As NoiseUnitType)
             Graph.LevelUnit = CType(value, SaDisplayLib.LevelUnitType)
-            ShowTrace()
         End Set
     End Property
 
