@@ -1,10 +1,12 @@
 // Stand-in for the VISA interop library (Ivi.Visa.Interop), which no package registry serves.
-// It is no VISA: it plays one simple instrument. Every command written is kept; a query is
-// answered from a reply table that the user supplies (a text file, one "query=reply" a line,
-// named by the environment variable VISA_REPLIES or found as VisaReplies.txt beside the
-// program), and a setting's query ("X?") that the table does not hold is answered with the value
-// last written for that setting ("X value"), numbers with a unit suffix given in base units
-// ("100MHz" answers 100000000). Without a reply table Open fails as with no instrument connected.
+// It is no VISA: it plays one simple instrument. Every command written is kept. A setting's query
+// ("X?") is answered with the value last written for that setting ("X value"), numbers with a
+// unit suffix given in base units ("100MHz" answers 100000000); writing a value for X, where X
+// does not itself end in ":AUTO", turns X:AUTO off, as an instrument does. Every other query, and
+// a setting not written yet (its power-on value), is answered from a reply table that the user
+// supplies (a text file, one "query=reply" a line, named by the environment variable
+// VISA_REPLIES or found as VisaReplies.txt beside the program). Without a reply table Open fails
+// as with no instrument connected.
 // Only the members that the SA library calls are here.
 using System;
 using System.Collections.Generic;
@@ -95,14 +97,17 @@ namespace Ivi.Visa.Interop
             if (cmd.Contains("?"))
             {
                 string value;
-                if (replies.TryGetValue(cmd, out value)) pending = value;
-                else if (cmd.EndsWith("?") && settings.TryGetValue(cmd.TrimEnd('?'), out value)) pending = InBaseUnits(value);
+                if (cmd.EndsWith("?") && settings.TryGetValue(cmd.TrimEnd('?'), out value)) pending = InBaseUnits(value);
+                else if (replies.TryGetValue(cmd, out value)) pending = value;
                 else pending = null;
             }
             else
             {
                 var sp = cmd.IndexOf(' ');
-                if (sp > 0) settings[cmd.Substring(0, sp)] = cmd.Substring(sp + 1).Trim();
+                if (sp <= 0) return;
+                var name = cmd.Substring(0, sp);
+                settings[name] = cmd.Substring(sp + 1).Trim();
+                if (!name.EndsWith(":AUTO", StringComparison.OrdinalIgnoreCase)) settings[name + ":AUTO"] = "OFF";
             }
         }
 

@@ -68,23 +68,26 @@ Public Class ControlSATests
     End Sub
 
     <Fact>
-    Public Sub SetupSendsTheConditionsAndReadsThemBack()
+    Public Sub SetupSendsTheConditionsAndReadsBackWhatWasSetOrInAutoTheInstrumentsValues()
         sa.Open()
-        sa.SaCond.FreqStart = "30" : sa.SaCond.FreqStop = "300"
-        sa.SaCond.RbwAuto = False : sa.SaCond.Rbw = "10"
-        sa.Setup()
-        Assert.Contains(":FREQ:STAR 30MHz", Instrument.Written)
-        Assert.Contains(":BAND:AUTO OFF", Instrument.Written)
-        Assert.Contains(":BAND 10kHz", Instrument.Written)
-        Assert.Equal("30", sa.SaCond.FreqStart)
-        Assert.Equal("300", sa.SaCond.FreqStop)
-        ' A value the instrument chose itself comes from the reply table.
-        Assert.Equal(100, sa.RbwkHz)
-        Assert.Equal("20", sa.SaCond.AttDb)
-        Assert.True(sa.SaCond.AttAuto)
-        Assert.False(sa.SaCond.RbwAuto)
-        Assert.Equal("200", sa.SaCond.SweepTimeS)
-        Assert.Equal(11, sa.TPoints)
+        With sa.SaCond
+            .FreqStart = "30" : .FreqStop = "300"
+            .AttAuto = True : .RbwAuto = True : .VbwAuto = True : .SweepTimeAuto = True
+            ' In auto mode the values the instrument chose itself come from the reply table.
+            sa.Setup()
+            Assert.Equal({"30", "300", "20", "100", "300", "200"}, {.FreqStart, .FreqStop, .AttDb, .Rbw, .Vbw, .SweepTimeS})
+            Assert.Equal({True, True, True, True}, {.AttAuto, .RbwAuto, .VbwAuto, .SweepTimeAuto})
+            Assert.Equal(11, sa.TPoints)
+            .AttAuto = False : .AttDb = "30"
+            .RbwAuto = False : .Rbw = "10"
+            .VbwAuto = False : .Vbw = "30"
+            .SweepTimeAuto = False : .SweepTimeS = "50"
+            sa.Setup()
+            Assert.Contains(":BAND:AUTO OFF", Instrument.Written)
+            Assert.Contains(":BAND 10kHz", Instrument.Written)
+            Assert.Equal({"30", "10", "30", "50"}, {.AttDb, .Rbw, .Vbw, .SweepTimeS})
+            Assert.Equal({False, False, False, False}, {.AttAuto, .RbwAuto, .VbwAuto, .SweepTimeAuto})
+        End With
     End Sub
 
     <Fact>
