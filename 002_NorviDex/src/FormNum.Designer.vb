@@ -320,7 +320,6 @@ Partial Class FormNum
         Me.btnEnter.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
             Or System.Windows.Forms.AnchorStyles.Left) _
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.btnEnter.DialogResult = System.Windows.Forms.DialogResult.OK
         Me.btnEnter.Location = New System.Drawing.Point(231, 264)
         Me.btnEnter.Margin = New System.Windows.Forms.Padding(5, 4, 5, 4)
         Me.btnEnter.Name = "btnEnter"

@@ -45,7 +45,6 @@ Public Class FormNum
         Dim Newvalue As Decimal
         If (Decimal.TryParse(txtValue.Text, Newvalue) = False) Then
             ' Unparsable text keeps the dialog open instead of closing with OK.
-            Me.DialogResult = Windows.Forms.DialogResult.None
             Return
         End If
 
@@ -59,10 +58,10 @@ Public Class FormNum
             Me.txtValue.SelectAll()
             ' The clamped value goes back into the box and the dialog stays open, so the user must
             ' press Enter again to accept it.
-            Me.DialogResult = Windows.Forms.DialogResult.None
             Me.Refresh()
         Else
             Me._value = Newvalue
+            Me.DialogResult = Windows.Forms.DialogResult.OK
         End If
     End Sub
 
@@ -70,10 +69,10 @@ Public Class FormNum
         Dim start As Integer = Me.txtValue.SelectionStart
         Dim length As Integer = Me.txtValue.SelectionLength
         ' Clicking a keypad button takes focus, so focus and the caret or selection are restored
-        ' before SendKeys types into the box.
+        ' before the keys are typed into the box.
         Me.txtValue.Focus()
         Me.txtValue.Select(start, length)
-        SendKeys.Send(text)
+        Me.txtValue.TypeKeys(text)
     End Sub
 
     Public Overloads Shared Function [Pow](ByVal v1 As Decimal, ByVal v2 As Decimal) As Decimal

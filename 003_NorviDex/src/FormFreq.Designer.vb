@@ -78,7 +78,6 @@ Partial Class FormFreq
         Me.btnGHz.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
             Or System.Windows.Forms.AnchorStyles.Left) _
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.btnGHz.DialogResult = System.Windows.Forms.DialogResult.OK
         Me.btnGHz.Location = New System.Drawing.Point(207, 3)
         Me.btnGHz.Name = "btnGHz"
         Me.btnGHz.Size = New System.Drawing.Size(63, 37)
@@ -105,7 +104,6 @@ Partial Class FormFreq
         Me.btnkHz.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
             Or System.Windows.Forms.AnchorStyles.Left) _
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.btnkHz.DialogResult = System.Windows.Forms.DialogResult.OK
         Me.btnkHz.Location = New System.Drawing.Point(207, 89)
         Me.btnkHz.Name = "btnkHz"
         Me.btnkHz.Size = New System.Drawing.Size(63, 37)
@@ -173,7 +171,6 @@ Partial Class FormFreq
         Me.btnMHz.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
             Or System.Windows.Forms.AnchorStyles.Left) _
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.btnMHz.DialogResult = System.Windows.Forms.DialogResult.OK
         Me.btnMHz.Location = New System.Drawing.Point(207, 46)
         Me.btnMHz.Name = "btnMHz"
         Me.btnMHz.Size = New System.Drawing.Size(63, 37)
@@ -200,7 +197,6 @@ Partial Class FormFreq
         Me.btnHz.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
             Or System.Windows.Forms.AnchorStyles.Left) _
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.btnHz.DialogResult = System.Windows.Forms.DialogResult.OK
         Me.btnHz.Location = New System.Drawing.Point(207, 132)
         Me.btnHz.Name = "btnHz"
         Me.btnHz.Size = New System.Drawing.Size(63, 37)

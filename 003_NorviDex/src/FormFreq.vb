@@ -64,12 +64,11 @@ Public Class FormFreq
             Me.txtValue.Text = New Frequency(freq).ToString()
             Me.txtValue.Focus()
             Me.txtValue.SelectAll()
-            ' Unit buttons carry DialogResult.OK; resetting it keeps the dialog open to show the
-            ' clamped value, and Hz stays unchanged.
-            Me.DialogResult = System.Windows.Forms.DialogResult.None
+            ' The dialog stays open to show the clamped value, and Hz stays unchanged.
             Me.Refresh()
         Else
             Me._hz = freq
+            Me.DialogResult = System.Windows.Forms.DialogResult.OK
         End If
     End Sub
 
@@ -97,11 +96,11 @@ Public Class FormFreq
     Public Sub SendKey(ByVal text As String)
         Dim before As Integer = Me.txtValue.SelectionStart
         Dim len As Integer = Me.txtValue.SelectionLength
-        ' SendKeys goes to the focused control, so focus returns to the text box with the
-        ' selection saved before the button took it.
+        ' The keys go to the text box, so focus returns to it with the selection saved before the
+        ' button took it.
         Me.txtValue.Focus()
         Me.txtValue.Select(before, len)
-        SendKeys.Send(text)
+        Me.txtValue.TypeKeys(text)
     End Sub
 
     Public Shared Function Pow(v1 As Decimal, v2 As Decimal) As Decimal

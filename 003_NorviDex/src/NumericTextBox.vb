@@ -68,6 +68,20 @@ Public Class NumericTextBox
         End Select
     End Sub
 
+    ''' <summary>
+    ''' Types text as its keys would, through the key filter: each character replaces the
+    ''' selection, and Back deletes the selection or the character before the caret.
+    ''' </summary>
+    Public Sub TypeKeys(ByVal text As String)
+        For Each key As Char In text
+            Dim e As New KeyPressEventArgs(key)
+            Me.OnKeyPress(e)
+            If e.Handled Then Continue For
+            If key = ControlChars.Back AndAlso Me.SelectionLength = 0 AndAlso 0 < Me.SelectionStart Then Me.Select(Me.SelectionStart - 1, 1)
+            Me.SelectedText = If(key = ControlChars.Back, "", key.ToString())
+        Next
+    End Sub
+
     Protected Overridable Sub OnDownEnterKey(ByVal e As EventArgs)
         RaiseEvent DownEnterKey(Me, e)
     End Sub

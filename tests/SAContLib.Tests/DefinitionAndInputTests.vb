@@ -47,6 +47,37 @@ Public Class DefinitionAndInputTests
     End Sub
 
     <Fact>
+    Public Sub FrequencyKeypadTypesAndKeepsAnOutOfRangeEntryOpenClamped()
+        Dim def As New ClassSaDefine(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "SaDefine", "StandInSA.sat"))
+        Using ctl As New ControlSaCondFreq()
+            ctl.SaDef = def
+            ctl.numericStop.Text = "1GHz"
+            Dim shown As New List(Of String)
+            Dim timer As New Timer With {.Interval = 50}
+            AddHandler timer.Tick, Sub()
+                                       Dim f = Application.OpenForms.OfType(Of FormFreq)().FirstOrDefault()
+                                       If f Is Nothing Then Return
+                                       timer.Stop()
+                                       Dim closing As Integer = 0
+                                       AddHandler f.FormClosing, Sub() closing += 1
+                                       For Each key In {f.btn5, f.btn0, f.btn7, f.btnBack}
+                                           key.PerformClick()
+                                       Next
+                                       shown.Add(f.txtValue.Text)
+                                       ' 50 GHz is over the definition's 3000 MHz.
+                                       CType(f.Controls.Find("btnGHz", True).Single(), Button).PerformClick()
+                                       shown.Add(closing & "|" & f.txtValue.Text)
+                                       f.btnEnter.PerformClick()
+                                   End Sub
+            timer.Start()
+            ctl.TextBox_Click(ctl.numericStop, EventArgs.Empty)
+            timer.Dispose()
+            Assert.Equal({"50", "0|3GHz"}, shown)
+            Assert.Equal("3GHz", ctl.numericStop.Text)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ConditionControlShowsTheDefinitionAndChecksEveryEntry()
         Dim def As New ClassSaDefine(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "SaDefine", "StandInSA.sat"))
         Using ctl As New ControlSaCondition()
