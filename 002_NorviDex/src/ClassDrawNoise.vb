@@ -253,8 +253,8 @@ Public Class ClassDrawNoise
                             End If
                         Next
                     Next
-                    cgb.StartValue = max
-                    cgb.StopValue = min
+                    cgb.StartValue = min
+                    cgb.StopValue = max
                     For i As Integer = 0 To dxCount - 1
                         For d As Integer = 0 To dyCount - 1
                             val1 = tra1.PeakValue(aIndex, i, d)

@@ -64,17 +64,18 @@ Public Class ClassPrintReport
         Dim pddefault = SettingDialog.PrinterSettings
         Dim pd = PrintDocument
         pd.PrinterSettings = pddefault
+        pd.PrintController = New Printing.StandardPrintController()
         pd.Print()
     End Sub
     ''' <summary>
-    ''' Draws the page into a bitmap the size of the page bounds at one pixel per page unit, then
+    ''' Draws the page into a bitmap the size of the paper at one pixel per page unit, then
     ''' places that image in an A4 PDF.
     ''' </summary>
     Public Sub PrintPDF()
         Try
             Dim pgDefault = SettingDialog.PrinterSettings.DefaultPageSettings
 
-            Dim boundRct As Rectangle = New Rectangle(0, 0, pgDefault.Bounds.Width, pgDefault.Bounds.Height)
+            Dim boundRct As Rectangle = New Rectangle(0, 0, pgDefault.PaperSize.Width, pgDefault.PaperSize.Height)
             Dim marginLeft As Integer = pgDefault.Margins.Left
             Dim marginTop As Integer = pgDefault.Margins.Top
 

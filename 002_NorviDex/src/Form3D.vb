@@ -119,10 +119,13 @@ Public Class Form3D
         End Using
 
         ' Saves the last rendered bitmap in BMP format whatever extension was chosen, then opens
-        ' the file with its associated program.
+        ' the file with its associated program, if there is one.
         Dim bmp As Bitmap = Pb.GetPictInfo(Pict.ImageLayer.NoiseGraph).Image
         bmp.Save(fileName, System.Drawing.Imaging.ImageFormat.Bmp)
-        System.Diagnostics.Process.Start(fileName)
+        Try
+            System.Diagnostics.Process.Start(fileName)
+        Catch ex As System.ComponentModel.Win32Exception
+        End Try
     End Sub
 
     Private Sub CopyImageToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CopyImageToolStripMenuItem.Click

@@ -333,9 +333,11 @@ Public Class FormViewer
         displayConfig.Show(Me)
     End Sub
 
-    ''' <summary>Mesh on the maps, and the colour bar in BarDivision bands or smooth.</summary>
+    ''' <summary>Mesh on the maps at its pitch and colour, and the colour bar in BarDivision bands or smooth.</summary>
     Private Sub DisplayConfig_Changed(sender As Object, e As EventArgs)
         UcDataDisplay1.IsDrawGrid = displayConfig.IsMesh
+        UcDataDisplay1.MeshPitch = displayConfig.MeshValue
+        UcDataDisplay1.MeshColor = displayConfig.MeshColor
         UcGradientBarToolSet1.bar.ColorCount = CUShort(If(displayConfig.IsBar, displayConfig.BarDivision + 1, 256))
         Redraw()
     End Sub

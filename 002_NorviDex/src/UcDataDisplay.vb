@@ -3,9 +3,10 @@
 ''' -1 over the measure area at 0.75 opacity), and PbR shows the maps of up to four data sets in
 ''' Pct0 to Pct3, or with Difference each comparison set less the first. The map shows the
 ''' direction of CmbDirection (each angle of Settings.Direction, Peak -10, Total -20) as the map
-''' type of CmbNoiseImageType, coloured by GradientBar. A click on Pct0 to Pct3 raises
-''' CellClicked; in NoiseImageDragMode a drag on Pct0 selects IndexX1..IndexX2, IndexY1..IndexY2
-''' and raises SelectedAreaChanged. MarkPctBox draws the marks shown over Pct0.
+''' type of CmbNoiseImageType, coloured by GradientBar, with IsDrawGrid a mesh over each map. A
+''' click on Pct0 to Pct3 raises CellClicked; in NoiseImageDragMode Pct0 marks the selected area
+''' IndexX1..IndexX2, IndexY1..IndexY2, and a drag on it selects the area and raises
+''' SelectedAreaChanged. MarkPctBox draws the marks shown over Pct0.
 ''' </summary>
 Public Class UcDataDisplay
     Public Event SelectedAreaChanged()
@@ -38,6 +39,9 @@ Public Class UcDataDisplay
 
     Public Property GradientBar As CtlGradientBar
     Public Property IsDrawGrid As Boolean
+    ''' <summary>The mesh's lines lie MeshPitch user units (the measure area's mm) apart.</summary>
+    Public Property MeshPitch As Double = 10
+    Public Property MeshColor As Color = Color.Yellow
     Public Property Difference As Boolean
     Public Property IndexX1 As Integer
     Public Property IndexX2 As Integer
@@ -113,18 +117,37 @@ Public Class UcDataDisplay
         Dim lower As Double = GradientBar.StartValue, upper As Double = GradientBar.StopValue
         Select Case CType(CmbNoiseImageType.SelectedIndex, Pict.NoisemapType)
             Case Pict.NoisemapType.Normal
-                If other Is Nothing Then Return ClassDrawNoise.CreateChart(AngleIndex, pointPixel, GradientBar, data, IsDrawGrid, False)
-                Return ClassDrawNoise.CreateChart(AngleIndex, pointPixel, GradientBar, other, data, IsDrawGrid)
+                If other Is Nothing Then Return ClassDrawNoise.CreateChart(AngleIndex, pointPixel, GradientBar, data, False, False)
+                Return ClassDrawNoise.CreateChart(AngleIndex, pointPixel, GradientBar, other, data, False)
             Case Else
                 Dim gradation As Boolean = CmbNoiseImageType.SelectedIndex = Pict.NoisemapType.Gradation
-                If other Is Nothing Then Return ClassDrawNoiseContur.CreateChart(lower, upper, AngleIndex, pointPixel, data, IsDrawGrid, gradation)
-                Return ClassDrawNoiseContur.CreateChart(lower, upper, AngleIndex, pointPixel, data, other, IsDrawGrid, gradation)
+                If other Is Nothing Then Return ClassDrawNoiseContur.CreateChart(lower, upper, AngleIndex, pointPixel, data, False, gradation)
+                Return ClassDrawNoiseContur.CreateChart(lower, upper, AngleIndex, pointPixel, data, other, False, gradation)
         End Select
     End Function
 
     Private Shared Function Layer(image As Image, rect As RectangleF, opacity As Single) As PictureBoxEx.PictureInfo
         Return New PictureBoxEx.PictureInfo With {.Enabled = True, .Mode = PictureBoxEx.PictMode.Photo, .Path = String.Empty,
             .Image = image, .Pos = rect.Location, .pSize = rect.Size, .TranspRatio = opacity}
+    End Function
+
+    ''' <summary>
+    ''' The mesh over a map: its frame and lines MeshPitch apart from its corner, drawn as one
+    ''' polyline whose joins run along the frame.
+    ''' </summary>
+    Private Function MeshLayer(rect As RectangleF) As PictureBoxEx.PictureInfo
+        Dim pts As New List(Of PointF) From {rect.Location}
+        For x As Double = rect.Left + MeshPitch To rect.Right Step MeshPitch
+            Dim y As Single = pts.Last().Y
+            pts.AddRange({New PointF(CSng(x), y), New PointF(CSng(x), rect.Top + rect.Bottom - y)})
+        Next
+        pts.Add(New PointF(rect.Right, pts.Last().Y))
+        For y As Double = rect.Top + MeshPitch To rect.Bottom Step MeshPitch
+            Dim x As Single = pts.Last().X
+            pts.AddRange({New PointF(x, CSng(y)), New PointF(rect.Left + rect.Right - x, CSng(y))})
+        Next
+        Return New PictureBoxEx.PictureInfo With {.Enabled = True, .Mode = PictureBoxEx.PictMode.FrameBox,
+            .Pos = rect.Location, .pSize = rect.Size, .Points = pts.ToArray(), .DrwPen = New Pen(MeshColor)}
     End Function
 
     ''' <summary>Draws every map again.</summary>
@@ -135,10 +158,12 @@ Public Class UcDataDisplay
         Next
         Dim list = ClassAppData.ListOfData
         If list Is Nothing OrElse list.Count = 0 OrElse GradientBar Is Nothing Then Return
+        If AreaSettingMode = ClassUserControlEvent.EnumAreaSettingMode.NoiseImageDragMode Then Mark(IndexX1, IndexY1, IndexX2, IndexY2)
         For i As Integer = 0 To Math.Min(list.Count, 4) - 1
             Dim map As Image = CreateMap(list(i), If(Difference AndAlso i > 0, list(0), Nothing))
             If map Is Nothing Then Continue For
             PbR.Pcts(i).SetPicture(Pict.ImageLayer.NoiseGraph, Layer(map, MapRect(list(i)), 1.0F), False)
+            If IsDrawGrid Then PbR.Pcts(i).SetPicture(Pict.ImageLayer.Mesh, MeshLayer(MapRect(list(i))), True)
             If i = 0 Then
                 PbR.Pct0.SetPicture(Pict.ImageLayer.Marker, Layer(marks, MapRect(list(0)), 1.0F), True)
                 Dim photo As ClassPhotoData = list(0).Settings.Photo
@@ -146,6 +171,7 @@ Public Class UcDataDisplay
                     PbL.SetPicture(Pict.ImageLayer.MeasureObject, Layer(photo.Image, photo.Rectangle, 1.0F), False)
                 End If
                 PbL.SetPicture(Pict.ImageLayer.NoiseGraph, Layer(map, MapRect(list(0)), 0.75F), True)
+                If IsDrawGrid Then PbL.SetPicture(Pict.ImageLayer.Mesh, MeshLayer(MapRect(list(0))), True)
             End If
         Next
     End Sub

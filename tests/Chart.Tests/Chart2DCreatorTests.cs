@@ -27,4 +27,17 @@ public class Chart2DCreatorTests
         Assert.Equal(bar.GetColor(-30), bar.GetColor(-35));
         Assert.NotEqual(bar.GetColor(-40), bar.GetColor(-35));
     }
+
+    [Fact]
+    public void EachValueTakesTheColourOfTheLegendBlockItLiesIn()
+    {
+        // Three blocks of 20 pixels over -20..-80: -20..-40, -40..-60 and -60..-80.
+        using (var bar = new ColorBar { Minimum = -80, Maximum = -20, ColorCount = 3, Size = new Size(10, 60) })
+        using (var legend = new Bitmap(10, 60))
+        {
+            bar.DrawToBitmap(legend, new Rectangle(0, 0, 10, 60));
+            foreach (var value in new[] { -25.0, -45, -75 })
+                Assert.Equal(legend.GetPixel(5, (int)(-20 - value)).ToArgb(), bar.GetColor(value).ToArgb());
+        }
+    }
 }

@@ -23,6 +23,22 @@ Public Class DrawTests
     End Sub
 
     <Fact>
+    Public Sub DifferenceMapOfOneDirectionColoursEachCellByItsDifferenceOnAnUprightBar()
+        Dim a = Sample.Data(), c = Sample.Data()
+        ' c less a: +10 dB at the peak cell (3, 2), -20 dB at the corner (0, 0), 0 elsewhere.
+        c.TraceData.Add(3, 2, 0, String.Join(",", Enumerable.Repeat("-20", 21)))
+        c.TraceData.Add(0, 0, 0, String.Join(",", Enumerable.Repeat("-75", 21)))
+        a.TraceData.PeakSearch()
+        c.TraceData.PeakSearch()
+        Dim bar = DrawTests.Bar()
+        Using map = CType(ClassDrawNoise.CreateChart(0, 4, bar, a, c, False), Bitmap)
+            Assert.Equal({-20.0, 10.0}, {bar.StartValue, bar.StopValue})
+            Assert.Equal(Color.Red.ToArgb(), map.GetPixel(3 * 4 + 1, 2 * 4 + 1).ToArgb())
+            Assert.Equal(Color.Blue.ToArgb(), map.GetPixel(1, 1).ToArgb())
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ContourMapHasItsGridPointsInTheBarColoursOfTheirLevels()
         Dim data = Sample.Data()
         data.TraceData.PeakSearch()

@@ -38,6 +38,16 @@ Public Class ViewerTests
         Raise(pct, "OnMouseClick", New MouseEventArgs(MouseButtons.Left, 1, p.X, p.Y, 0))
     End Sub
 
+    ''' <summary>
+    ''' Answers a save-file dialog with the file's path, once Mono's dialog has drawn the pictures
+    ''' of its folder's images (closing it while it draws them hangs).
+    ''' </summary>
+    Private Shared Sub SaveAs(d As Form, file As String)
+        Pump(500)
+        All(d).OfType(Of ComboBox)().First(Function(c) c.Visible AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = file
+        All(d).OfType(Of Button)().First(Function(b) b.Text.Contains("Save")).PerformClick()
+    End Sub
+
     Private Function MapPixels(pct As PictureBoxEx) As Integer()
         Dim map = CType(pct.GetPictInfo(Pict.ImageLayer.NoiseGraph).Image, Bitmap)
         Return Enumerable.Range(0, map.Width).Select(Function(i) map.GetPixel(i, map.Height \ 2).ToArgb()).ToArray()
@@ -107,6 +117,46 @@ Public Class ViewerTests
         Assert.Equal(NoiseUnitType.dBuV, ClassAppData.UnitOfNois)
         Assert.Equal(77.0, viewer.UcGradientBarToolSet1.MaxValue)
         Assert.Equal(-30.0, viewer.UcGradientBarToolSet1.MaximumValue)
+    End Sub
+
+    <Fact>
+    Public Sub KeypadButtonsTypeAndAnOutOfRangeMaximumStaysOpenClamped()
+        viewer.OpenData(WriteFile(Sample.Data()))
+        Dim shown As New List(Of String)
+        Answer(Sub() Raise(viewer.UcGradientBarToolSet1.txtMax, "OnClick", EventArgs.Empty),
+               Sub(d)
+                   Dim f = CType(d, FormNum)
+                   Dim closing As Integer = 0
+                   AddHandler f.FormClosing, Sub() closing += 1
+                   For Each key In {f.btn1, f.btn5, f.btn0, f.btn0, f.btn7, f.btnBack}
+                       key.PerformClick()
+                   Next
+                   shown.Add(f.txtValue.Text)
+                   f.btnEnter.PerformClick()
+                   shown.Add(closing & "|" & f.txtValue.Text)
+                   f.btnEnter.PerformClick()
+               End Sub)
+        Assert.Equal({"1500", "0|999"}, shown)
+        Assert.Equal(999.0, viewer.UcGradientBarToolSet1.MaximumValue)
+    End Sub
+
+    <Fact>
+    Public Sub MeshFollowsItsPitchAndColour()
+        viewer.OpenData(WriteFile(Sample.Data()))
+        viewer.MenuDisplayConfig.PerformClick()
+        Dim config = Application.OpenForms.OfType(Of FormDisplayConfigEasy)().Single()
+        Dim colour = Color.FromArgb(10, 200, 30)
+        config.num_mesh.Value = 7.5D
+        config.btn_mesh.BackColor = colour
+        config.chk_mesh.Checked = True
+        Dim pct0 = viewer.UcDataDisplay1.PbR.Pct0
+        Using shot As New Bitmap(pct0.Width, pct0.Height)
+            pct0.DrawToBitmap(shot, New Rectangle(Point.Empty, pct0.Size))
+            Dim meshAt = Function(x As Double) Enumerable.Range(-1, 3).Any(Function(i) shot.GetPixel(CInt(pct0.UserXtoPbX(x)) + i, CInt(pct0.UserYtoPbY(23))).ToArgb() = colour.ToArgb())
+            ' The measure area runs from x = 10 mm: lines at 17.5, 25 and 32.5 mm, none at the cell edge 20 mm.
+            Assert.True(meshAt(17.5) AndAlso meshAt(25) AndAlso meshAt(32.5))
+            Assert.False(meshAt(20))
+        End Using
     End Sub
 
     <Fact>
@@ -194,22 +244,48 @@ Public Class ViewerTests
         Assert.Equal(4, ClassAppData.ListOfData(0).TraceData.PeakIndex(0, 3, 2))
         Dim view3D = Application.OpenForms.OfType(Of Form3D)().Single()
         Assert.NotNull(All(view3D).OfType(Of PictureBoxEx)().Single().GetPictInfo(Pict.ImageLayer.NoiseGraph).Image)
+        ' Its image is saved as BMP, and the window stays open though no program opens the file.
+        Dim bmp As String = Path.Combine(Path.GetTempPath(), "view3d-test.bmp")
+        File.Delete(bmp)
+        Answer(AddressOf view3D.SaveImageToolStripMenuItem.PerformClick, Sub(d) SaveAs(d, bmp))
+        Assert.StartsWith("BM", File.ReadAllText(bmp))
+        Assert.True(view3D.Visible)
         ' The PDF report: a file is chosen, the report written and its completion told.
         Dim pdf As String = Path.Combine(Path.GetTempPath(), "report-test.pdf")
         File.Delete(pdf)
-        Dim shown = Answer(AddressOf viewer.MenuReportOutput.PerformClick,
-                           Sub(d)
-                               All(d).OfType(Of ComboBox)().First(Function(c) c.Visible AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = pdf
-                               All(d).OfType(Of Button)().First(Function(b) b.Text.Contains("Save")).PerformClick()
-                           End Sub,
-                           Sub(d) d.Close())
+        Dim shown = Answer(AddressOf viewer.MenuReportOutput.PerformClick, Sub(d) SaveAs(d, pdf), Sub(d) d.Close())
         Assert.Contains(My.Resources.MyStrings.MsgPDFComplete, shown)
         Assert.StartsWith("%PDF", File.ReadAllText(pdf))
+        ' The report is drawn on the paper's full size.
+        Using page As New Bitmap("prtpdf.bmp")
+            Dim paper = New Printing.PrinterSettings().DefaultPageSettings.PaperSize
+            Assert.Equal(New Size(paper.Width, paper.Height), page.Size)
+        End Using
         viewer.MenuClose.PerformClick()
         Assert.Null(ClassAppData.ListOfData)
         Assert.False(viewer.MenuSave.Enabled)
         viewer.MenuExit.PerformClick()
         Assert.False(viewer.Visible)
+    End Sub
+
+    ''' <summary>How many jobs the print system holds or has done.</summary>
+    Private Shared Function PrintJobs() As Integer
+        Using lpstat = Process.Start(New ProcessStartInfo("lpstat", "-W all -o") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+            Return lpstat.StandardOutput.ReadToEnd().Split({vbLf}, StringSplitOptions.RemoveEmptyEntries).Length
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub PrintAfterPrintPreviewSendsAPrintJob()
+        viewer.OpenData(WriteFile(Sample.Data()))
+        Answer(AddressOf viewer.MenuPrintPreview.PerformClick,
+               Sub(d)
+                   Pump(500)
+                   d.Close()
+               End Sub)
+        Dim jobs As Integer = PrintJobs()
+        viewer.MenuPrint.PerformClick()
+        Assert.Equal(jobs + 1, PrintJobs())
     End Sub
 
     <Fact>
@@ -227,6 +303,11 @@ Public Class ViewerTests
             Assert.Equal({1, 3, 1, 2}, {viewer.UcDataDisplay1.IndexX1, viewer.UcDataDisplay1.IndexX2, viewer.UcDataDisplay1.IndexY1, viewer.UcDataDisplay1.IndexY2})
             Assert.Equal("12 files", f.LabelGridPoints.Text)
             Assert.Equal("X1 = 15.00mm , 1", f.LabelXmm1.Text)
+            ' Reset marks the whole grid in place of the dragged area.
+            f.ButtonResetArea.PerformClick()
+            Dim marks = CType(pct0.GetPictInfo(Pict.ImageLayer.Marker).Image, Bitmap)
+            Assert.Equal(Color.Magenta.ToArgb(), marks.GetPixel(1, 20).ToArgb())
+            Assert.Equal(0, marks.GetPixel(9, 12).A)
             f.Close()
         End Using
         Assert.Equal(ClassUserControlEvent.EnumAreaSettingMode.CalDoseMode, viewer.UcDataDisplay1.AreaSettingMode)

@@ -113,10 +113,10 @@ namespace Chart
 
         public Color GetColor(double value)
         {
-            // Snaps the value to the band at or above it, so the picture matches the blocks in the
-            // legend. With -20..-80 and 7 colours, -35 gives i = 1 and colour of -30. Out-of-range
+            // Snaps the value to the legend block it lies in, so the picture matches the blocks in
+            // the legend. With -20..-80 and 7 colours, -35 gives i = 1 and colour of -30. Out-of-range
             // values are clamped later in GetColorInner.
-            var i = (int)((Maximum - value) / Span * (ColorCount - 1));
+            var i = (int)((Maximum - value) / Span * ColorCount);
             var v = Maximum - ((Maximum - Minimum) * i / (ColorCount - 1));
             return GetColorInner(v);
         }
