@@ -86,17 +86,7 @@ Public Class ClassPrintReport
                                                         (boundRct.Height - marginTop - marginTop))
             'MarginBounds
 
-            Dim img As New Bitmap(boundRct.Width, boundRct.Height)
-            Dim g As Graphics = Graphics.FromImage(img)
-            g.Clear(Color.White)
-
-            ' A hand-built event argument lets CreateReport draw on the bitmap exactly as it does
-            ' on the printer.
-            Dim ppea As Printing.PrintPageEventArgs =
-                New Printing.PrintPageEventArgs(g, margin, boundRct, pgDefault)
-            If Not CreateReport(ppea) Then
-                Throw New Exception(My.Resources.MyStrings.MsgErr016)
-            End If
+            Dim img As Bitmap = CreateReportImage(margin, boundRct, pgDefault)
             img.Save("prtpdf.bmp") 'export image to file
 
             Dim filename = System.IO.Path.GetFileName(FormViewer.OpFileName)
@@ -128,7 +118,6 @@ Public Class ClassPrintReport
                 MessageBox.Show(My.Resources.MyStrings.MsgPDFComplete)
             End Try
 
-            g = Nothing
             img = Nothing
         Catch ex As Exception
             Debug.Print("PDF Print error :" & ex.Message)
@@ -158,11 +147,28 @@ Public Class ClassPrintReport
         Return ResultFile
     End Function
 
+    ''' <summary>
+    ''' The page drawn by CreateReport into a bitmap of the page's bounds at one pixel per page
+    ''' unit, through a hand-built event argument, exactly as it draws on the printer.
+    ''' </summary>
+    Private Function CreateReportImage(ByVal margin As Rectangle, ByVal bounds As Rectangle, ByVal pg As PageSettings) As Bitmap
+        Dim img As New Bitmap(bounds.Width, bounds.Height)
+        Using g As Graphics = Graphics.FromImage(img)
+            g.Clear(Color.White)
+            If Not CreateReport(New Printing.PrintPageEventArgs(g, margin, bounds, pg)) Then
+                Throw New Exception(My.Resources.MyStrings.MsgErr016)
+            End If
+        End Using
+        Return img
+    End Function
+
     Private Sub PrintDocument1_PrintPage(
             ByVal sender As Object, ByVal e As PrintPageEventArgs)
-        If Not CreateReport(e) Then
-            Throw New Exception(My.Resources.MyStrings.MsgErr016)
-        End If
+        ' The page goes out as the report's image: Mono's printing moves text away from where the
+        ' preview puts it, and an image lands where the preview shows it.
+        Using img As Bitmap = CreateReportImage(e.MarginBounds, e.PageBounds, e.PageSettings)
+            e.Graphics.DrawImage(img, e.PageBounds)
+        End Using
         ' The report is always a single page.
         e.HasMorePages = False
     End Sub

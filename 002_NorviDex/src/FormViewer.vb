@@ -235,11 +235,18 @@ Public Class FormViewer
 
     ''' <summary>dBm or dBuV: the colour bar's labels, the spectrum and the 3D view follow.</summary>
     Private Sub CmbUnit_SelectedIndexChanged(sender As Object, e As EventArgs)
+        ' ChangeUnit converts the labels: they show the user's range first, not a difference map's.
+        UcGradientBarToolSet1.ShowRange(Nothing)
         UcGradientBarToolSet1.ChangeUnit(UcDataDisplay1.CmbUnit.SelectedIndex)
         ClassAppData.UnitOfNois = CType(UcDataDisplay1.CmbUnit.SelectedItem, NoiseUnitType)
         UcSaDisplay1.LevelUnit = ClassAppData.UnitOfNois
         allSpectrum?.SetUnit(ClassAppData.UnitOfNois)
         Redraw()
+    End Sub
+
+    ''' <summary>The colour bar's labels show a one-direction difference map's range while it is shown, else the user's.</summary>
+    Private Sub UcDataDisplay1_Drawn(differenceRange() As Double) Handles UcDataDisplay1.Drawn
+        UcGradientBarToolSet1.ShowRange(differenceRange)
     End Sub
 
     Private Sub CmbDirection_SelectedIndexChanged(sender As Object, e As EventArgs)
@@ -294,8 +301,9 @@ Public Class FormViewer
     End Sub
 
     Private Sub Menu3D_Click(sender As Object, e As EventArgs) Handles Menu3D.Click, ContextMenu3D.Click
+        Dim offset As Double = UcGradientBarToolSet1.UnitDistance * UcGradientBarToolSet1.IndexOfUnit
         Dim f As New Form3D With {.DisplayData = ClassAppData.ListOfData(0), .AngleIndex = UcDataDisplay1.AngleIndex,
-                                  .LowerLimit = UcGradientBarToolSet1.MinValue, .UpperLimit = UcGradientBarToolSet1.MaxValue}
+                                  .LowerLimit = UcGradientBarToolSet1.MinimumValue + offset, .UpperLimit = UcGradientBarToolSet1.MaximumValue + offset}
         f.Show(Me)
     End Sub
 

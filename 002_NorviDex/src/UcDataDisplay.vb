@@ -6,11 +6,14 @@
 ''' type of CmbNoiseImageType, coloured by GradientBar, with IsDrawGrid a mesh over each map. A
 ''' click on Pct0 to Pct3 raises CellClicked; in NoiseImageDragMode Pct0 marks the selected area
 ''' IndexX1..IndexX2, IndexY1..IndexY2, and a drag on it selects the area and raises
-''' SelectedAreaChanged. MarkPctBox draws the marks shown over Pct0.
+''' SelectedAreaChanged. MarkPctBox draws the marks shown over Pct0. A one-direction difference
+''' map is coloured on its own range, which ClassDrawNoise sets on the bar; the bar takes its range
+''' back for the other maps, and Drawn hands the difference range on (Nothing when none is shown).
 ''' </summary>
 Public Class UcDataDisplay
     Public Event SelectedAreaChanged()
     Public Event CellClicked(ByVal d As Integer, ByVal x As Integer, ByVal y As Integer)
+    Public Event Drawn(ByVal differenceRange() As Double)
 
     ''' <summary>The four maps of PbR, two by two.</summary>
     Public Class MapPanel
@@ -157,7 +160,11 @@ Public Class UcDataDisplay
             pct.Clear()
         Next
         Dim list = ClassAppData.ListOfData
-        If list Is Nothing OrElse list.Count = 0 OrElse GradientBar Is Nothing Then Return
+        If list Is Nothing OrElse list.Count = 0 OrElse GradientBar Is Nothing Then
+            RaiseEvent Drawn(Nothing)
+            Return
+        End If
+        Dim range() As Double = {GradientBar.StartValue, GradientBar.StopValue}
         If AreaSettingMode = ClassUserControlEvent.EnumAreaSettingMode.NoiseImageDragMode Then Mark(IndexX1, IndexY1, IndexX2, IndexY2)
         For i As Integer = 0 To Math.Min(list.Count, 4) - 1
             Dim map As Image = CreateMap(list(i), If(Difference AndAlso i > 0, list(0), Nothing))
@@ -174,6 +181,10 @@ Public Class UcDataDisplay
                 If IsDrawGrid Then PbL.SetPicture(Pict.ImageLayer.Mesh, MeshLayer(MapRect(list(0))), True)
             End If
         Next
+        Dim drawn() As Double = {GradientBar.StartValue, GradientBar.StopValue}
+        GradientBar.StartValue = range(0)
+        GradientBar.StopValue = range(1)
+        RaiseEvent Drawn(If(drawn.SequenceEqual(range), Nothing, drawn))
     End Sub
 
     ''' <summary>The grid cell under a pixel of a map, or Nothing outside the grid.</summary>

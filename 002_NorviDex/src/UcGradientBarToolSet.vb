@@ -255,6 +255,17 @@ Public Class UcGradientBarToolSet
         Return True
     End Function
 
+    ''' <summary>
+    ''' The labels alone show a difference map's range (lower, upper) as it is, or with Nothing the
+    ''' bar's range in the shown unit again; the bar keeps its range.
+    ''' </summary>
+    Public Sub ShowRange(ByVal range() As Double)
+        If range Is Nothing Then range = {bar.StartValue + UnitDstnc * UnitIndex, bar.StopValue + UnitDstnc * UnitIndex}
+        txtMin.Text = range(0).ToString(_Format)
+        txtMax.Text = range(1).ToString(_Format)
+        Call SetLabelValue(range(1), range(0))
+    End Sub
+
     Private Sub SetLabelValue(ByVal max As Double, ByVal min As Double)
         ' The three inner labels sit at the quarter points. For max -40 and min -80, c is 10,
         ' giving -70, -60 and -50.
@@ -300,6 +311,8 @@ Public Class UcGradientBarToolSet
                 ' This sets the check box directly, not through the Checked property, so a manual
                 ' edit also raises CheckedChanged.
                 cAuto.Checked = False
+                ' The other label may show a difference map's range: the edit starts from the bar's.
+                ShowRange(Nothing)
                 label.Text = form.Value.ToString()
                 Fix()
             End If

@@ -3,9 +3,9 @@ Public Module Sample
     ''' <summary>
     ''' Directions 0 and 90 over a 6 by 5 grid of 5 mm cells from (10, 20), 21 points from 30 to
     ''' 230 MHz. Each trace lies at -90 dBm with a peak at point 10 that is highest (-30 dBm at 0
-    ''' degrees) at cell (3, 2); the 90 degree trace is 6 dB lower.
+    ''' degrees) at cell (3, 2); the 90 degree trace is 6 dB lower. Shift raises every level.
     ''' </summary>
-    Public Function Data(Optional model As String = "Board A") As ClassData
+    Public Function Data(Optional model As String = "Board A", Optional shift As Double = 0) As ClassData
         Dim d As New ClassData
         d.MeasInfo.Model = model
         d.MeasInfo.Comment = "first"
@@ -27,7 +27,7 @@ Public Module Sample
             For y As Integer = 0 To 4
                 For a As Integer = 0 To 1
                     Dim peak As Double = -30 - 6 * a - 5 * (Math.Abs(x - 3) + Math.Abs(y - 2))
-                    d.TraceData.Add(x, y, a, String.Join(",", Enumerable.Range(0, 21).Select(Function(i) If(i = 10, peak, If(i = 4, -60.0, -90.0)).ToString())))
+                    d.TraceData.Add(x, y, a, String.Join(",", Enumerable.Range(0, 21).Select(Function(i) (If(i = 10, peak, If(i = 4, -60.0, -90.0)) + shift).ToString())))
                 Next
             Next
         Next

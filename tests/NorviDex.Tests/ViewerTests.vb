@@ -204,6 +204,28 @@ Public Class ViewerTests
     End Sub
 
     <Fact>
+    Public Sub OneDirectionDifferenceMapShowsItsRangeAndLeavesTheUsersRange()
+        viewer.OpenData(WriteFile(Sample.Data()))
+        Dim bar = viewer.UcGradientBarToolSet1
+        Dim pct0 = viewer.UcDataDisplay1.PbR.Pct0
+        viewer.UcDataDisplay1.CmbDirection.SelectedIndex = 0
+        Dim normal = MapPixels(pct0)
+        viewer.AddComparisonData(WriteFile(Sample.Data("Board B", 10)))
+        viewer.MenuCmp1.PerformClick()
+        ' The labels show the differences' range, also in the other unit.
+        Assert.Equal({"10", "0"}, {bar.txtMax.Text, bar.txtMin.Text})
+        viewer.UcDataDisplay1.CmbUnit.SelectedIndex = 1
+        Assert.Equal({"10", "0"}, {bar.txtMax.Text, bar.txtMin.Text})
+        viewer.MenuCmp1.PerformClick()
+        Assert.Equal({"87", "27"}, {bar.txtMax.Text, bar.txtMin.Text})
+        Assert.Equal(normal, MapPixels(pct0))
+        viewer.MenuCmp1.PerformClick()
+        viewer.Close()
+        Dim saved = CType(XmlReadWriter.Read(FilePath.APP_DATA, GetType(AppConfig)), AppConfig)
+        Assert.Equal({-80.0, -20.0}, {saved.NoisMin, saved.NoisMax})
+    End Sub
+
+    <Fact>
     Public Sub SaveKeepsTheHeaderEditsCommentAndPhoto()
         viewer.OpenData(WriteFile(Sample.Data()))
         viewer.UcDataHeader1.tbModel.Text = "Board Z"
