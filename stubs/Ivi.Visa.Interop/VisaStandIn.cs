@@ -2,11 +2,14 @@
 // It is no VISA: it plays one simple instrument. Every command written is kept. A setting's query
 // ("X?") is answered with the value last written for that setting ("X value"), numbers with a
 // unit suffix given in base units ("100MHz" answers 100000000); writing a value for X, where X
-// does not itself end in ":AUTO", turns X:AUTO off, as an instrument does. Every other query, and
-// a setting not written yet (its power-on value), is answered from a reply table that the user
-// supplies (a text file, one "query=reply" a line, named by the environment variable
-// VISA_REPLIES or found as VisaReplies.txt beside the program). Without a reply table Open fails
-// as with no instrument connected.
+// does not itself end in ":AUTO", turns X:AUTO off, and writing X:AUTO ON (or 1) drops the value
+// written for X, so that X? answers its power-on value again, as an instrument in auto chooses its
+// own. Writing a centre (:FREQ:CENT) or a span (:FREQ:SPAN) sets the start and stop (:FREQ:STAR,
+// :FREQ:STOP) that the centre and the span last written give: centre - span/2 and centre + span/2.
+// Every other query, and a setting not written yet (its power-on value), is answered from a reply
+// table that the user supplies (a text file, one "query=reply" a line, named by the environment
+// variable VISA_REPLIES or found as VisaReplies.txt beside the program). Without a reply table
+// Open fails as with no instrument connected.
 // Only the members that the SA library calls are here.
 using System;
 using System.Collections.Generic;
@@ -106,8 +109,18 @@ namespace Ivi.Visa.Interop
                 var sp = cmd.IndexOf(' ');
                 if (sp <= 0) return;
                 var name = cmd.Substring(0, sp);
-                settings[name] = cmd.Substring(sp + 1).Trim();
+                var value = cmd.Substring(sp + 1).Trim();
+                settings[name] = value;
                 if (!name.EndsWith(":AUTO", StringComparison.OrdinalIgnoreCase)) settings[name + ":AUTO"] = "OFF";
+                else if (value.Equals("ON", StringComparison.OrdinalIgnoreCase) || value == "1") settings.Remove(name.Substring(0, name.Length - 5));
+                string centre, span;
+                if (Regex.IsMatch(name, "^:FREQ:(CENT|SPAN)$", RegexOptions.IgnoreCase)
+                    && settings.TryGetValue(":FREQ:CENT", out centre) && settings.TryGetValue(":FREQ:SPAN", out span))
+                {
+                    double c = double.Parse(InBaseUnits(centre), CultureInfo.InvariantCulture), half = double.Parse(InBaseUnits(span), CultureInfo.InvariantCulture) / 2;
+                    settings[":FREQ:STAR"] = (c - half).ToString("R", CultureInfo.InvariantCulture);
+                    settings[":FREQ:STOP"] = (c + half).ToString("R", CultureInfo.InvariantCulture);
+                }
             }
         }
 
