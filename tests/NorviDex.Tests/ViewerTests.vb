@@ -219,6 +219,7 @@ Public Class ViewerTests
         viewer.MenuCmp1.PerformClick()
         Assert.Equal({"87", "27"}, {bar.txtMax.Text, bar.txtMin.Text})
         Assert.Equal(normal, MapPixels(pct0))
+        ' Closing with the difference map shown saves the user's range.
         viewer.MenuCmp1.PerformClick()
         viewer.Close()
         Dim saved = CType(XmlReadWriter.Read(FilePath.APP_DATA, GetType(AppConfig)), AppConfig)
