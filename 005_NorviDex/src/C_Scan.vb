@@ -220,7 +220,6 @@ End Class
         ' Resetting PosY0 makes the next height query rebuild its Y-band cache unless aY is
         ' -1. PosX0 and the probe settings are kept.
         PosY0 = -1
-        Pbd = -1
         Xmin = Double.MaxValue
         Ymin = Double.MaxValue
         Xmax = Double.MinValue
@@ -373,7 +372,9 @@ End Class
 
         ' After the first call the X window reaches from the previous X to this one, so the
         ' footprint covers the whole move. Example: previous X 10.0, now 12.0 and Dx(0) 1.25
-        ' give Xs 875 and Xe 1325.
+        ' give Xs 875 and Xe 1325. A negative PosX0 is taken as no previous position, so the
+        ' window starts at this X.
+        If Me.PosX0 < 0 Then Me.PosX0 = aX
         If Me.PosX0 <> aX Then
             If aX > Me.PosX0 Then
                 Xa = Me.PosX0 : Xb = aX

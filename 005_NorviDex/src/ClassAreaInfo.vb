@@ -218,15 +218,15 @@
     ' ライン調整（上）
     Private Sub MoveLineTop(ByVal dx As Double, ByVal dy As Double, ByRef ps As Position)
         ' The top edge stops at MinY. Reaching or passing the bottom edge swaps the edges and
-        ' hands the drag to the bottom edge. With Y0 = 10, Y1 = 30 and dy = 25 the result is Y0 =
-        ' 30, Y1 = 35, L = 5; dy = 20 gives L = 0.
+        ' hands the drag to the bottom edge, which stops at MaxY. With Y0 = 10, Y1 = 30 and dy =
+        ' 25 the result is Y0 = 30, Y1 = 35, L = 5; dy = 20 gives L = 0.
         If _Y0 + dy < _MinY Then
             _Y0 = _MinY
             _L = Math.Abs(_Y1 - _Y0)
         ElseIf _Y0 + dy >= _Y1 Then
             Dim t As Double = _Y0 + dy
             _Y0 = _Y1
-            _Y1 = t
+            _Y1 = Math.Min(t, _MaxY)
             _L = Math.Abs(_Y1 - _Y0)
             ps = Position.OnLineBottom
         Else
@@ -238,14 +238,14 @@
     ' ライン調整（下）
     Private Sub MoveLineBottom(ByVal dx As Double, ByVal dy As Double, ByRef ps As Position)
         ' The bottom edge stops at MaxY. Reaching or passing the top edge swaps the edges and
-        ' hands the drag to the top edge.
+        ' hands the drag to the top edge, which stops at MinY.
         If _Y1 + dy > _MaxY Then
             _Y1 = _MaxY
             _L = Math.Abs(_Y1 - _Y0)
         ElseIf _Y1 + dy <= _Y0 Then
             Dim t As Double = _Y1 + dy
             _Y1 = _Y0
-            _Y0 = t
+            _Y0 = Math.Max(t, _MinY)
             _L = Math.Abs(_Y1 - _Y0)
             ps = Position.OnLineTop
         Else
@@ -257,14 +257,14 @@
     ' ライン調整（左）
     Private Sub MoveLineLeft(ByVal dx As Double, ByVal dy As Double, ByRef ps As Position)
         ' The left edge stops at MinX. Reaching or passing the right edge swaps the edges and
-        ' hands the drag to the right edge.
+        ' hands the drag to the right edge, which stops at MaxX.
         If _X0 + dx < _MinX Then
             _X0 = _MinX
             _W = Math.Abs(_X1 - _X0)
         ElseIf _X0 + dx >= _X1 Then
             Dim t As Double = _X0 + dx
             _X0 = _X1
-            _X1 = t
+            _X1 = Math.Min(t, _MaxX)
             _W = Math.Abs(_X1 - _X0)
             ps = Position.OnlineRight
         Else
@@ -276,14 +276,14 @@
     ' ライン調整（右）
     Private Sub MoveLineRight(ByVal dx As Double, ByVal dy As Double, ByRef ps As Position)
         ' The right edge stops at MaxX. Reaching or passing the left edge swaps the edges and
-        ' hands the drag to the left edge.
+        ' hands the drag to the left edge, which stops at MinX.
         If _X1 + dx > _MaxX Then
             _X1 = _MaxX
             _W = Math.Abs(_X1 - _X0)
         ElseIf _X1 + dx <= _X0 Then
             Dim t As Double = _X1 + dx
             _X1 = _X0
-            _X0 = t
+            _X0 = Math.Max(t, _MinX)
             _W = Math.Abs(_X1 - _X0)
             ps = Position.OnLineLeft
         Else
@@ -295,28 +295,31 @@
     ' 点調整（左上）
     Private Sub MovePointTopLeft(ByVal dx As Double, ByVal dy As Double, ByRef ps As Position)
         ' Each axis is checked separately. Crossing the opposite edge on both axes hands the drag
-        ' to the opposite corner; crossing on one axis hands it to the adjacent corner. W and L
-        ' are set only in the branch without a swap.
+        ' to the opposite corner; crossing on one axis hands it to the adjacent corner, and the
+        ' other axis follows the pointer. Every edge stays inside the region, and W and L are set
+        ' from the corners after each move.
         If _X0 + dx >= _X1 And _Y0 + dy >= _Y1 Then
             '右下に反転
             Dim x As Double = _X0 + dx
             _X0 = _X1
-            _X1 = x
+            _X1 = Math.Min(x, _MaxX)
             Dim y As Double = _Y0 + dy
             _Y0 = _Y1
-            _Y1 = y
+            _Y1 = Math.Min(y, _MaxY)
             ps = Position.OnPointBottomRight
         ElseIf _X0 + dx >= _X1 And _Y0 + dy < _Y1 Then
             '右上に反転
             Dim x As Double = _X0 + dx
             _X0 = _X1
-            _X1 = x
+            _X1 = Math.Min(x, _MaxX)
+            _Y0 = Math.Max(_Y0 + dy, _MinY)
             ps = Position.OnPointTopRight
         ElseIf _X0 + dx < _X1 And _Y0 + dy >= _Y1 Then
             '左下に反転
             Dim y As Double = _Y0 + dy
             _Y0 = _Y1
-            _Y1 = y
+            _Y1 = Math.Min(y, _MaxY)
+            _X0 = Math.Max(_X0 + dx, _MinX)
             ps = Position.OnPointBottomLeft
         Else
             ' Without a swap, each axis is clamped to its own lower bound independently.
@@ -330,9 +333,9 @@
             Else
                 _Y0 += dy
             End If
-            _W = Math.Abs(_X1 - _X0)
-            _L = Math.Abs(_Y1 - _Y0)
         End If
+        _W = Math.Abs(_X1 - _X0)
+        _L = Math.Abs(_Y1 - _Y0)
     End Sub
 
     ' 点調整（右上）
@@ -342,22 +345,24 @@
             '左下に反転
             Dim x As Double = _X1 + dx
             _X1 = _X0
-            _X0 = x
+            _X0 = Math.Max(x, _MinX)
             Dim y As Double = _Y0 + dy
             _Y0 = _Y1
-            _Y1 = y
+            _Y1 = Math.Min(y, _MaxY)
             ps = Position.OnPointBottomLeft
         ElseIf _X1 + dx <= _X0 And _Y0 + dy < _Y1 Then
             '左上に反転
             Dim x As Double = _X1 + dx
             _X1 = _X0
-            _X0 = x
+            _X0 = Math.Max(x, _MinX)
+            _Y0 = Math.Max(_Y0 + dy, _MinY)
             ps = Position.OnPointTopLeft
         ElseIf _X1 + dx > _X0 And _Y0 + dy >= _Y1 Then
             '右下に反転
             Dim y As Double = _Y0 + dy
             _Y0 = _Y1
-            _Y1 = y
+            _Y1 = Math.Min(y, _MaxY)
+            _X1 = Math.Min(_X1 + dx, _MaxX)
             ps = Position.OnPointBottomRight
         Else
             If _X1 + dx > _MaxX Then
@@ -370,9 +375,9 @@
             Else
                 _Y0 += dy
             End If
-            _W = Math.Abs(_X1 - _X0)
-            _L = Math.Abs(_Y1 - _Y0)
         End If
+        _W = Math.Abs(_X1 - _X0)
+        _L = Math.Abs(_Y1 - _Y0)
     End Sub
 
     ' 点調整（左下）
@@ -382,22 +387,24 @@
             '右上に反転
             Dim x As Double = _X0 + dx
             _X0 = _X1
-            _X1 = x
+            _X1 = Math.Min(x, _MaxX)
             Dim y As Double = _Y1 + dy
             _Y1 = _Y0
-            _Y0 = y
+            _Y0 = Math.Max(y, _MinY)
             ps = Position.OnPointTopRight
         ElseIf _X0 + dx >= _X1 And _Y1 + dy > _Y0 Then
             '右下に反転
             Dim x As Double = _X0 + dx
             _X0 = _X1
-            _X1 = x
+            _X1 = Math.Min(x, _MaxX)
+            _Y1 = Math.Min(_Y1 + dy, _MaxY)
             ps = Position.OnPointBottomRight
         ElseIf _X0 + dx < _X1 And _Y1 + dy <= _Y0 Then
             '左上に反転
             Dim y As Double = _Y1 + dy
             _Y1 = _Y0
-            _Y0 = y
+            _Y0 = Math.Max(y, _MinY)
+            _X0 = Math.Max(_X0 + dx, _MinX)
             ps = Position.OnPointTopLeft
         Else
             If _X0 + dx < _MinX Then
@@ -410,9 +417,9 @@
             Else
                 _Y1 += dy
             End If
-            _W = Math.Abs(_X1 - _X0)
-            _L = Math.Abs(_Y1 - _Y0)
         End If
+        _W = Math.Abs(_X1 - _X0)
+        _L = Math.Abs(_Y1 - _Y0)
     End Sub
 
     ' 点調整（右下）
@@ -422,22 +429,24 @@
             '左上に反転
             Dim x As Double = _X1 + dx
             _X1 = _X0
-            _X0 = x
+            _X0 = Math.Max(x, _MinX)
             Dim y As Double = _Y1 + dy
             _Y1 = _Y0
-            _Y0 = y
+            _Y0 = Math.Max(y, _MinY)
             ps = Position.OnPointTopLeft
         ElseIf _X1 + dx <= _X0 And _Y1 + dy > _Y0 Then
             '左下に反転
             Dim x As Double = _X1 + dx
             _X1 = _X0
-            _X0 = x
+            _X0 = Math.Max(x, _MinX)
+            _Y1 = Math.Min(_Y1 + dy, _MaxY)
             ps = Position.OnPointBottomLeft
         ElseIf _X1 + dx > _X0 And _Y1 + dy <= _Y0 Then
             '右上に反転
             Dim y As Double = _Y1 + dy
             _Y1 = _Y0
-            _Y0 = y
+            _Y0 = Math.Max(y, _MinY)
+            _X1 = Math.Min(_X1 + dx, _MaxX)
             ps = Position.OnPointTopRight
         Else
             If _X1 + dx > _MaxX Then
@@ -450,9 +459,9 @@
             Else
                 _Y1 += dy
             End If
-            _W = Math.Abs(_X1 - _X0)
-            _L = Math.Abs(_Y1 - _Y0)
         End If
+        _W = Math.Abs(_X1 - _X0)
+        _L = Math.Abs(_Y1 - _Y0)
     End Sub
 #End Region
 

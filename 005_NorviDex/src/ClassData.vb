@@ -1,17 +1,42 @@
 Public Class ClassFileManager
     Public Shared Function LoadFromBinaryFile(path As String) As Object
-        Dim fs As New IO.FileStream(path, IO.FileMode.Open, IO.FileAccess.Read)
-        Dim bf As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter
-        Dim retobj As Object  = bf.Deserialize(fs)
-        fs.Close()
-        Return retobj
+        Using fs As New IO.FileStream(path, IO.FileMode.Open, IO.FileAccess.Read)
+            ' The binder lets the file make only the types that a data file holds.
+            Dim bf As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter With {.Binder = New DataFileBinder}
+            Dim retobj As Object  = bf.Deserialize(fs)
+            fs.Close()
+            Return retobj
+        End Using
     End Function
     Public Shared Sub SaveToBinaryFile(obj As Object, path As String)
-        Dim fs As New IO.FileStream(path, IO.FileMode.Create, IO.FileAccess.Write)
-        Dim bf As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter
-        bf.Serialize(fs, obj)
-        fs.Close()
+        Using fs As New IO.FileStream(path, IO.FileMode.Create, IO.FileAccess.Write)
+            Dim bf As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter
+            bf.Serialize(fs, obj)
+            fs.Close()
+        End Using
     End Sub
+
+    ''' <summary>
+    ''' Binds the classes of this library and of the SA library, and the framework's plain values,
+    ''' lists, colours and bitmaps that they hold, with arrays and lists of these. Any other type
+    ''' named in a file throws, and the file is refused.
+    ''' </summary>
+    Private NotInheritable Class DataFileBinder
+        Inherits System.Runtime.Serialization.SerializationBinder
+        Private Shared ReadOnly FrameworkTypes As Type() = {GetType(String), GetType(Decimal), GetType(DateTime), GetType(List(Of )),
+            GetType(Bitmap), GetType(Color), GetType(PointF), GetType(SizeF), GetType(RectangleF)}
+        Public Overrides Function BindToType(ByVal assemblyName As String, ByVal typeName As String) As Type
+            Dim t As Type = Type.GetType(typeName & ", " & assemblyName)
+            If t IsNot Nothing AndAlso Allowed(t) Then Return t
+            Throw New System.Runtime.Serialization.SerializationException(typeName)
+        End Function
+        Private Shared Function Allowed(ByVal t As Type) As Boolean
+            If t.IsArray Then Return Allowed(t.GetElementType())
+            If t.IsConstructedGenericType Then Return Allowed(t.GetGenericTypeDefinition()) AndAlso t.GetGenericArguments().All(AddressOf Allowed)
+            Return t.Assembly Is GetType(ClassData).Assembly OrElse t.Assembly Is GetType(ClassSaParameter).Assembly OrElse
+                t.IsPrimitive OrElse FrameworkTypes.Contains(t)
+        End Function
+    End Class
 End Class
 <Serializable()>
 Public Class ClassData

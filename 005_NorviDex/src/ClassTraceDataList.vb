@@ -523,7 +523,8 @@ Public Class ClassTraceDataList
 
                 'ピーク検索
                 Dim Mx As Integer = Integer.MinValue
-                For i As Integer = SrchIdxS To SrchIdxE
+                ' A trace shorter than the range is searched to its own end.
+                For i As Integer = SrchIdxS To Math.Min(SrchIdxE, Trc.Length - 1)
                     If bReject AndAlso RejIdx(i) Then
                         Continue For
                     End If

@@ -42,6 +42,10 @@ Public Class DataClassTests
         Assert.Null(back.TraceData.PItem)
         Assert.True(back.TraceData.MakePeakAndTotalData())
         Assert.Equal({4000, 4000, 2000}, back.TraceData.PItem(0, 0).TraceData)
+        ' A file that names a type no data file holds is refused.
+        ClassFileManager.SaveToBinaryFile(New ArrayList From {"not data"}, file)
+        Assert.Throws(Of Runtime.Serialization.SerializationException)(Function() ClassFileManager.LoadFromBinaryFile(file))
+        IO.File.Delete(file)
     End Sub
 
     <Fact>
@@ -85,6 +89,10 @@ Public Class DataClassTests
         Assert.Equal(2000, list(0, 0, 0).PeakValue)
         Assert.Equal({-4000, 4000}, list.PeakSearch(0, -1, 99))
         Assert.Equal({-5000, 4000}, list.PeakSearch(0, 0, 0))
+        ' A trace shorter than the trace points is searched to its own end.
+        list.Add(0, 0, 0, "5,7")
+        list.PeakSearch()
+        Assert.Equal({1, 700}, {list(0, 0, 0).PeakIndex, list(0, 0, 0).PeakValue})
     End Sub
 
     <Fact>
@@ -106,12 +114,18 @@ Public Class DataClassTests
         surface.SetStep(1, 1)
         ' A probe 2 mm across: half of it plus half the step reaches 1.5 mm around the point.
         surface.SetProbe(New Double(,) {{0, 2}, {0, 0}, {0, 0}}, 0)
-        Assert.Equal(1.0, surface.GetHeight(2, 5))
+        ' The first footprint lies around its own point only.
+        Assert.Equal(1.0, surface.GetHeight(8, 5))
         ' The next footprint reaches back over the move from the previous X.
-        Assert.Equal(3.5, surface.GetHeight(4, 5))
+        Assert.Equal(3.5, surface.GetHeight(2, 5))
         ' A second ring 6 mm across lowered by 1 mm reaches the peak from farther away.
         surface.SetProbe(New Double(,) {{0, 2}, {1, 6}, {0, 0}}, 0)
         Assert.Equal(2.5, surface.GetHeight(2, 8))
+        ' Data loaded again after Clear is searched with the same probe.
+        surface.Clear()
+        surface.AddData(5, 5, 3.5)
+        surface.AddData(5, 2, 1.0)
+        Assert.Equal(2.5, surface.GetHeight(5, 2))
     End Sub
 
     <Fact>
@@ -142,5 +156,15 @@ Public Class DataClassTests
         area.Fix(ps, 0, 25, ps)
         Assert.Equal({35.0, 40.0}, {area.Y0, area.Y1})
         Assert.Equal(ClassAreaInfo.Position.OnLineBottom, ps)
+        ' A corner dragged past the opposite edge sizes the area anew, and a move keeps that size.
+        ps = ClassAreaInfo.Position.OnPointTopLeft
+        area.Fix(ps, 30, 0, ps)
+        Assert.Equal(ClassAreaInfo.Position.OnPointTopRight, ps)
+        area.Fix(ClassAreaInfo.Position.InSideArea, 80, 0, ps)
+        Assert.Equal({90.0, 100.0, 10.0}, {area.X0, area.X1, area.W})
+        ' An edge dragged past the other one stops at the region's limit.
+        ps = ClassAreaInfo.Position.OnLineTop
+        area.Fix(ps, 0, 70, ps)
+        Assert.Equal({40.0, 100.0, 60.0}, {area.Y0, area.Y1, area.L})
     End Sub
 End Class
