@@ -507,7 +507,7 @@ Public Class ClassDrawNoiseContur
         If GrdBar IsNot Nothing Then
             ColorScaleTest.ColorArray = {GrdBar.StopColor, GrdBar.MidColor3, GrdBar.MidColor2, GrdBar.MidColor1, GrdBar.StartColor}
         End If
-        ImgChart = Chart2D.Chart2DCreator.CreateContour(Of Double)(ColorScaleTest, nXHigh, nYHigh, zD, Gradient, nXCount, nYCount)
+        ImgChart = Chart2D.Chart2DCreator.CreateContour(Of Double)(ColorScaleTest, nXHigh, nYHigh, zD, isDrawGRID, nXCount, nYCount)
         ColorScaleTest = Nothing
 
         If isDrawGRID = True Then

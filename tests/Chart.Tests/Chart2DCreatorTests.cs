@@ -1,4 +1,5 @@
 using System.Drawing;
+using System.Linq;
 using Chart;
 using Chart2D;
 using Xunit;
@@ -26,6 +27,23 @@ public class Chart2DCreatorTests
         // Band snapping: -35 lies between the bands of -30 and -40 and takes the one above it.
         Assert.Equal(bar.GetColor(-30), bar.GetColor(-35));
         Assert.NotEqual(bar.GetColor(-40), bar.GetColor(-35));
+    }
+
+    [Fact]
+    public void ContourDrawsItsGridLinesOnlyWhenAsked()
+    {
+        var bar = new ColorBar { Minimum = -80, Maximum = -20, ColorCount = 7 };
+        // Every cell is below the cutoff, so only grid lines can show; two lines a side lie on the edges.
+        var values = new double?[,] { { -99, -99 }, { -99, -99 } };
+        using (var plain = (Bitmap)Chart2DCreator.CreateContour(bar, 9, 9, values, false, 2, 2))
+        using (var grid = (Bitmap)Chart2DCreator.CreateContour(bar, 9, 9, values, true, 2, 2))
+        {
+            for (int i = 0; i < 9; i++)
+                Assert.Equal(0, plain.GetPixel(i, 0).A + plain.GetPixel(0, i).A);
+            Assert.Contains(Enumerable.Range(0, 9), i => grid.GetPixel(i, 0).A > 0);
+            Assert.Contains(Enumerable.Range(0, 9), i => grid.GetPixel(0, i).A > 0);
+            Assert.Equal(0, grid.GetPixel(4, 4).A);
+        }
     }
 
     [Fact]

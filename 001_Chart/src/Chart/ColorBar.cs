@@ -83,18 +83,20 @@ namespace Chart
 
         protected virtual void PaintLiner(Graphics g)
         {
-            LinearGradientBrush brush = new LinearGradientBrush(ClientRectangle, new Color(), new Color(), LinearGradientMode.Vertical);
-            ColorBlend blend = new ColorBlend();
-            blend.Colors = ColorArray;
-            blend.Positions = new float[ColorArray.Length];
-            for (int i = 0; i < blend.Positions.Length; i++)
+            using (LinearGradientBrush brush = new LinearGradientBrush(ClientRectangle, new Color(), new Color(), LinearGradientMode.Vertical))
             {
-                // Spreads the stops evenly from 0 to 1; with four colours they sit at 0, 1/3, 2/3
-                // and 1.
-                blend.Positions[i] = i / ((float)blend.Positions.Length - 1);
+                ColorBlend blend = new ColorBlend();
+                blend.Colors = ColorArray;
+                blend.Positions = new float[ColorArray.Length];
+                for (int i = 0; i < blend.Positions.Length; i++)
+                {
+                    // Spreads the stops evenly from 0 to 1; with four colours they sit at 0, 1/3, 2/3
+                    // and 1.
+                    blend.Positions[i] = i / ((float)blend.Positions.Length - 1);
+                }
+                brush.InterpolationColors = blend;
+                g.FillRectangle(brush, this.ClientRectangle);
             }
-            brush.InterpolationColors = blend;
-            g.FillRectangle(brush, this.ClientRectangle);
         }
         protected virtual void PaintBlock(Graphics g)
         {

@@ -55,10 +55,10 @@ namespace Chart2D
             var mX = values?.GetLength(0) ?? 0;
             var mY = values?.GetLength(1) ?? 0;
 
-            // Maps the first and last pixel onto the first and last cell; width 1 divides by zero,
-            // giving NaN or infinity.
-            var unitX = ((double)mX - 1) / ((double)width - 1);
-            var unitY = ((double)mY - 1) / ((double)height - 1);
+            // Maps the first and last pixel onto the first and last cell; a width or height of 1
+            // takes the first cell.
+            var unitX = ((double)mX - 1) / Math.Max((double)width - 1, 1);
+            var unitY = ((double)mY - 1) / Math.Max((double)height - 1, 1);
 
             var backColor = Color.FromArgb(0, 255, 255, 255);
 
@@ -158,8 +158,8 @@ namespace Chart2D
             int sw = dblmap.GetLength(0);
             int sh = dblmap.GetLength(1);
 
-            var wf = (double)(sw - 1) / (double)(width - 1);
-            var hf = (double)(sh - 1) / (double)(height - 1);
+            var wf = (double)(sw - 1) / Math.Max(width - 1, 1);
+            var hf = (double)(sh - 1) / Math.Max(height - 1, 1);
 
             // Cubic convolution kernel: 1 at distance 0, 0 at 1 and beyond 2. Across four taps the
             // weights sum to 1.
@@ -289,6 +289,10 @@ namespace Chart2D
 
             Marshal.Copy(dbuf, 0, dstData.Scan0, dbuf.Length);
             dstImg.UnlockBits(dstData);
+            if (gline)
+            {
+                DrawGrid(dstImg, Color.Gray, xline, yline);
+            }
 
             {
                 var ts = watch.ElapsedMilliseconds;
