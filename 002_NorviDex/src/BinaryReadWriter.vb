@@ -18,6 +18,7 @@ Public Class BinaryReadWriter
         Try
             ret = bi.Deserialize(rfs)
         Catch ex As Exception
+            rfs.Dispose()
             Throw
         End Try
         rfs.Close()
@@ -38,6 +39,7 @@ Public Class BinaryReadWriter
         Try
             bi.Serialize(rfs, obj)
         Catch ex As Exception
+            rfs.Dispose()
             Throw
         End Try
         rfs.Close()

@@ -53,6 +53,7 @@ Public Class ClassDrawNoise
                                 Else
                                     g.FillRectangle(tBrush, i * pi, d * pi, pi, pi)
                                 End If
+                                tBrush.Dispose()
 
                             Next
                         Next
@@ -72,6 +73,7 @@ Public Class ClassDrawNoise
                                         DrawArrow(g, dataObject.Settings.Direction(dat.MaxPeakDegreeIndex(i, d)), i, d, pointPixel)
                                     End If
                                 End If
+                                tBrush.Dispose()
                             Next
                         Next
 
@@ -85,6 +87,7 @@ Public Class ClassDrawNoise
                                 Else
                                     g.FillRectangle(tBrush, i * pi, d * pi, pi, pi)
                                 End If
+                                tBrush.Dispose()
                             Next
                         Next
 
@@ -102,6 +105,7 @@ Public Class ClassDrawNoise
                                 Else
                                     g.FillRectangle(tBrush, i * pi, d * pi, pi, pi)
                                 End If
+                                tBrush.Dispose()
 
                             Next
                         Next
@@ -127,6 +131,7 @@ Public Class ClassDrawNoise
 
                                     tBrush = New SolidBrush(cgb.GetColor(value))
                                     g.FillRectangle(tBrush, i * pi, d * pi, pi, pi)
+                                    tBrush.Dispose()
                                 End If
 
                             Next
@@ -159,6 +164,7 @@ Public Class ClassDrawNoise
                                     tBrush = New SolidBrush(cgb.GetColor(value))
 
                                     g.FillRectangle(tBrush, i * pi, d * pi, pi, pi)
+                                    tBrush.Dispose()
                                 End If
 
                             Next
@@ -199,6 +205,7 @@ Public Class ClassDrawNoise
 
 
         ' 〜イメージを返す。
+        g.Dispose()
         Return bmp
 
 
@@ -211,10 +218,11 @@ Public Class ClassDrawNoise
         Dim cgb As CtlGradientBar = ctrlGrdBar
         Dim dob1 As ClassData = datObject1
         Dim dob2 As ClassData = datObject2
-        Dim dIndexCount As Integer = dob1.TraceData.CountD
-        Dim dxCount As Integer = dob1.TraceData.CountX
-        Dim dyCount As Integer = dob1.TraceData.CountY
         Dim chekPeak As Boolean = dob1.Settings.Band.MeasMode = 0
+        ' The grid comes from the traces in peak mode and from the measurement data in hold mode.
+        Dim dIndexCount As Integer = If(chekPeak, dob1.TraceData.CountD, dob1.MeasData.CountD)
+        Dim dxCount As Integer = If(chekPeak, dob1.TraceData.CountX, dob1.MeasData.CountX)
+        Dim dyCount As Integer = If(chekPeak, dob1.TraceData.CountY, dob1.MeasData.CountY)
 
         ' 〜1点のピクセル数を得る。
         Dim pi As Integer = 1
@@ -264,6 +272,7 @@ Public Class ClassDrawNoise
                                 val3 = val2 - val1
                                 tBrush = New SolidBrush(cgb.GetColor(val3))
                                 g.FillRectangle(tBrush, i * pi, d * pi, pi, pi)
+                                tBrush.Dispose()
                             End If
                         Next
                     Next
@@ -278,6 +287,7 @@ Public Class ClassDrawNoise
                                 val3 = val2 - val1
                                 tBrush = New SolidBrush(cgb.GetColor(val3))
                                 g.FillRectangle(tBrush, i * pi, d * pi, pi, pi)
+                                tBrush.Dispose()
                             End If
 
                         Next
@@ -293,6 +303,7 @@ Public Class ClassDrawNoise
                                 val3 = val2 - val1
                                 tBrush = New SolidBrush(cgb.GetColor(val3))
                                 g.FillRectangle(tBrush, i * pi, d * pi, pi, pi)
+                                tBrush.Dispose()
                             End If
 
                         Next
@@ -312,9 +323,10 @@ Public Class ClassDrawNoise
                             val2 = mrb.MaxLevel(aIndex, i, d)
 
                             If CheckBlank(val1, val2) Then
-                                val3 = val1 - val2
+                                val3 = val2 - val1
                                 tBrush = New SolidBrush(cgb.GetColor(val3))
                                 g.FillRectangle(tBrush, i * pi, d * pi, pi, pi)
+                                tBrush.Dispose()
 
                             End If
                         Next
@@ -341,9 +353,10 @@ Public Class ClassDrawNoise
 
                             Next
                             If CheckBlank(val1, val2) Then
-                                val3 = val1 - val2
+                                val3 = val2 - val1
                                 tBrush = New SolidBrush(cgb.GetColor(val3))
                                 g.FillRectangle(tBrush, i * pi, d * pi, pi, pi)
+                                tBrush.Dispose()
                             End If
 
 
@@ -374,9 +387,10 @@ Public Class ClassDrawNoise
                             If CheckBlank(val1, val2) Then
                                 val1 = 10 * Math.Log10(val1)
                                 val2 = 10 * Math.Log10(val2)
-                                val3 = val1 - val2
+                                val3 = val2 - val1
                                 tBrush = New SolidBrush(cgb.GetColor(val3))
                                 g.FillRectangle(tBrush, i * pi, d * pi, pi, pi)
+                                tBrush.Dispose()
                             End If
 
                         Next
@@ -413,6 +427,7 @@ Public Class ClassDrawNoise
         End If
 
         ' 〜イメージを返す。
+        g.Dispose()
         Return bmp
 
 

@@ -105,18 +105,20 @@ Public Class ClassPrintReport
                     img.Save("prtpdf2.bmp")
                     ' マージンを設定する
                     .SetMargin(0, 0, 0, 0)
-                    .DrawSetImage(img, 0, 290, 312, 440.7)
+                    .DrawSetImage(img, 0, 290, 208, 293.8)
                 End With
             Catch ex As Exception
                 Debug.WriteLine("---" + vbCrLf _
                               + ex.Message + vbCrLf _
                               + ex.StackTrace)
                 MessageBox.Show(ex.Message, "エラー")
+                ' The error was shown, so completion is not told.
+                Return
             Finally
                 ' PdfClose runs whether or not the drawing succeeded.
                 pdfWriter.PdfClose()
-                MessageBox.Show(My.Resources.MyStrings.MsgPDFComplete)
             End Try
+            MessageBox.Show(My.Resources.MyStrings.MsgPDFComplete)
 
             img = Nothing
         Catch ex As Exception
@@ -183,8 +185,8 @@ Public Class ClassPrintReport
         Dim rtn As Boolean
 
         'Preview用コントロール設定
-        CtrlSadisplay = FormViewerObj.UcSaDisplay1
-        CtrlDtDisplay = FormViewerObj.UcDataDisplay1
+        CtrlSadisplay = FormViewerObj?.UcSaDisplay1
+        CtrlDtDisplay = FormViewerObj?.UcDataDisplay1
 
         Dim sf1 As New StringFormat
 
@@ -653,14 +655,14 @@ Public Class ClassPrintReport
             hrate = pRect.Height / bmp.Height
 
             ' If the image exceeds the cell in either direction, the smaller ratio fits it inside.
-            ' Otherwise the larger ratio is used: a 200x100 image in a 400x300 cell gives ratio 3,
-            ' drawn at 600x300.
+            ' Otherwise it is enlarged by the smaller ratio too, so it stays inside its cell: a
+            ' 200x100 image in a 400x300 cell gives ratio 2, drawn at 400x200.
             If (wpx < 0) OrElse (hpx < 0) Then
                 '等倍または縮小
                 ratio = Math.Min(wrate, hrate)
             Else
-                '全体に外接(拡大)
-                ratio = Math.Max(wrate, hrate)
+                '全体に内接(拡大)
+                ratio = Math.Min(wrate, hrate)
             End If
 
             xpx = Math.Floor(bmp.Size.Width * ratio)
@@ -670,10 +672,10 @@ Public Class ClassPrintReport
             hpx = pRect.Height - ypx
 
             ' The image is centred along the axis with more slack. Vertical centring measures
-            ' against H01, not the cell height.
+            ' against H01, half the height in the half-height cells of several data sets.
             If wpx < hpx Then
                 Dim H01 As Integer
-                If jj > 0 AndAlso cnt > 1 Then
+                If cnt > 1 AndAlso pRect.Height < H Then
                     H01 = CInt(Fix(H * 0.5))
                 Else
                     H01 = H

@@ -27,7 +27,8 @@ Public Class FormAllSpectrum
 
     Private Sub SpectrumGraph_Changed(ByVal sender As System.Object, ByVal e As SaDisplayLib.SaDisplayEventArgs) Handles spectrumGraph.Changed
         ' 表示周波数範囲に基づき、レベルが最大の値を探す
-        If data IsNot Nothing Then
+        ' Data without traces builds no display array, so there is nothing to search.
+        If data IsNot Nothing AndAlso array IsNot Nothing Then
             ' GetMax clamps the visible sweep range to the array bounds before searching.
             Dim max = array.GetMax(e.StartSweepPoint, e.StopSweepPoint)
             ViewStatus(max)

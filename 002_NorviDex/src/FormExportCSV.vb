@@ -13,6 +13,7 @@ Public Class FormExportCSV
     Private ReadOnly startTime As DateTime = DateTime.Now
     Private ReadOnly worker As New Thread(AddressOf Export)
     Private abortFlag As Boolean = False
+    Private exportEnded As Boolean = False
     Private ReadOnly RangeOption As Boolean = False
     Private ReadOnly IndexTrace1 As Integer = -1
     Private ReadOnly IndexTrace2 As Integer = -1
@@ -74,6 +75,17 @@ Public Class FormExportCSV
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
         abortFlag = True
     End Sub
+    ''' <summary>
+    ''' Closing the window while the export runs stops it as the abort button does; the worker then
+    ''' closes the form, so it never calls into a closed one.
+    ''' </summary>
+    Protected Overrides Sub OnFormClosing(e As FormClosingEventArgs)
+        If worker.IsAlive AndAlso Not exportEnded Then
+            abortFlag = True
+            e.Cancel = True
+        End If
+        MyBase.OnFormClosing(e)
+    End Sub
     Private Sub Export()
         Dim count = 0
         Try
@@ -105,6 +117,7 @@ Public Class FormExportCSV
                    End Sub)
         Finally
             ' Runs on completion, abort and error alike, ending ShowDialog for the caller.
+            exportEnded = True
             Invoke(New Action(AddressOf Close))
         End Try
     End Sub
@@ -127,56 +140,57 @@ Public Class FormExportCSV
         If IsNothing(vals) Then Return
 
         Dim enc As Encoding = Encoding.GetEncoding("Shift_JIS")
-        Dim sw As StreamWriter = New StreamWriter(filePath, False, enc)
-        sw.WriteLine("{0}", Path.GetFileName(Me.DataFileName))
-        sw.WriteLine()
-        sw.WriteLine("Frequency Start = {0} MHz", freqStart)
-        sw.WriteLine("Frequency Stop = {0} MHz", freqStop)
-        sw.WriteLine()
-
-        If Data.Settings.SetMode <> ClassSettingData.EnumSettingMode.Points Then
-            sw.WriteLine("x = {0:0.00}mm ({1}) ", x, indexX)
-            sw.WriteLine("y = {0:0.00}mm ({1}) ", y, indexY)
-        Else
-            ' In point mode the Y index selects a measurement point, so coordinates come from that
-            ' point instead of the grid.
-            Dim xx As Double = Data.Settings.MeasurePoints(indexY).X
-            Dim yy As Double = Data.Settings.MeasurePoints(indexY).Y
-            Dim zz As Double = Data.Settings.MeasurePoints(indexY).Z
-            sw.WriteLine("x = {0:0.00}mm", xx)
-            sw.WriteLine("y = {0:0.00}mm", yy)
-            sw.WriteLine("z = {0:0.00}mm", zz)
-        End If
-
-        sw.WriteLine("angle = {0}ﾟ ({1}) ", angle, indexD)
-        sw.WriteLine()
-
-        Dim tp = Data.TraceData.TracePoints
-        ' Evenly spaced points, for example 30 to 1000 MHz with 971 points is 1 MHz per step, so
-        ' index 5 gives 35 MHz.
-        Dim freq1 = freqStart + ((freqStop - freqStart) / (tp - 1)) * IndexTrace1
-        Dim freq2 = freqStart + ((freqStop - freqStart) / (tp - 1)) * IndexTrace2
-        If RangeOption Then
-            sw.WriteLine("Frequency Range")
-            sw.WriteLine("freq1 = {0:0.000000} MHz ({1}) ", freq1, IndexTrace1)
-            sw.WriteLine("freq2 = {0:0.000000} MHz ({1}) ", freq2, IndexTrace2)
+        Using sw As StreamWriter = New StreamWriter(filePath, False, enc)
+            sw.WriteLine("{0}", Path.GetFileName(Me.DataFileName))
             sw.WriteLine()
-        End If
+            sw.WriteLine("Frequency Start = {0} MHz", freqStart)
+            sw.WriteLine("Frequency Stop = {0} MHz", freqStop)
+            sw.WriteLine()
 
-        sw.WriteLine("[MHz],[{0}]", ClassAppData.NoisString.Trim)
-
-
-        For p As Integer = 0 To vals.Count - 1
-            If p >= IndexTrace1 And p <= IndexTrace2 Then
-                Dim freq As Double = freqStart + ((freqStop - freqStart) / (vals.Count - 1)) * p ' MHz
-                ' Stored values are hundredths. For example, 1234 becomes 12.34 before the integer
-                ' offset is added.
-                Dim val As Double = vals(p) / 100 + CInt(ClassAppData.UnitOfNois)
-                sw.WriteLine(freq.ToString("0.000000") & "," & val.ToString("0.00"))
+            If Data.Settings.SetMode <> ClassSettingData.EnumSettingMode.Points Then
+                sw.WriteLine("x = {0:0.00}mm ({1}) ", x, indexX)
+                sw.WriteLine("y = {0:0.00}mm ({1}) ", y, indexY)
+            Else
+                ' In point mode the Y index selects a measurement point, so coordinates come from that
+                ' point instead of the grid.
+                Dim xx As Double = Data.Settings.MeasurePoints(indexY).X
+                Dim yy As Double = Data.Settings.MeasurePoints(indexY).Y
+                Dim zz As Double = Data.Settings.MeasurePoints(indexY).Z
+                sw.WriteLine("x = {0:0.00}mm", xx)
+                sw.WriteLine("y = {0:0.00}mm", yy)
+                sw.WriteLine("z = {0:0.00}mm", zz)
             End If
-        Next
-        sw.Close()
-        sw.Dispose()
+
+            sw.WriteLine("angle = {0}ﾟ ({1}) ", angle, indexD)
+            sw.WriteLine()
+
+            Dim tp = Data.TraceData.TracePoints
+            ' Evenly spaced points, for example 30 to 1000 MHz with 971 points is 1 MHz per step, so
+            ' index 5 gives 35 MHz.
+            Dim freq1 = freqStart + ((freqStop - freqStart) / (tp - 1)) * IndexTrace1
+            Dim freq2 = freqStart + ((freqStop - freqStart) / (tp - 1)) * IndexTrace2
+            If RangeOption Then
+                sw.WriteLine("Frequency Range")
+                sw.WriteLine("freq1 = {0:0.000000} MHz ({1}) ", freq1, IndexTrace1)
+                sw.WriteLine("freq2 = {0:0.000000} MHz ({1}) ", freq2, IndexTrace2)
+                sw.WriteLine()
+            End If
+
+            sw.WriteLine("[MHz],[{0}]", ClassAppData.NoisString.Trim)
+
+
+            For p As Integer = 0 To vals.Count - 1
+                If p >= IndexTrace1 And p <= IndexTrace2 Then
+                    Dim freq As Double = freqStart + ((freqStop - freqStart) / (vals.Count - 1)) * p ' MHz
+                    ' Stored values are hundredths. For example, 1234 becomes 12.34 before the integer
+                    ' offset is added.
+                    Dim val As Double = vals(p) / 100 + CInt(ClassAppData.UnitOfNois)
+                    sw.WriteLine(freq.ToString("0.000000") & "," & val.ToString("0.00"))
+                End If
+            Next
+            sw.Close()
+            sw.Dispose()
+        End Using
     End Sub
     Private Sub UpdateProgress(fileName As String, nowCount As Integer)
         ' Average time per finished file times files left. For example, 30 s for 10 of 100 gives

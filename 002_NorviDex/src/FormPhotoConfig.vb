@@ -93,9 +93,11 @@ Public Class FormPhotoConfig
         CalcAspectRatio()
         ' 写真の有無
         Dim phpt As ClassPhotoData = mData.Settings.Photo
-        ' 写真の複写
-        mPhoto.Image = CType(phpt.Image.Clone, Image)
-        mPhoto.SetSize1(phpt.X0, phpt.Y0, phpt.X1, phpt.Y1) ' 座標とサイズの設定
+        ' 写真の複写 (settings without a photo leave mPhoto empty)
+        If phpt?.Image IsNot Nothing Then
+            mPhoto.Image = CType(phpt.Image.Clone, Image)
+            mPhoto.SetSize1(phpt.X0, phpt.Y0, phpt.X1, phpt.Y1) ' 座標とサイズの設定
+        End If
 
         '描画据え付け
         AddHandle()
@@ -542,9 +544,9 @@ Public Class FormPhotoConfig
                     mPhoto.Image = New Bitmap(cd.FileName)
                     mPhoto.SetSize1(phpt.X0, phpt.Y0, phpt.X1, phpt.Y1) ' 座標とサイズの設定
 
-                    ' 写真の表示
+                    ' 写真の表示 (a rectangle cleared by an earlier No stays cleared)
                     DrawPhoto()
-                    DrawRectangle(mSize.X0, mSize.Y0, mSize.W, mSize.L)
+                    If mSize IsNot Nothing Then DrawRectangle(mSize.X0, mSize.Y0, mSize.W, mSize.L)
 
                     '描画据え付け
                     AddHandle()
@@ -745,10 +747,10 @@ Public Class FormPhotoConfig
     End Sub
 
     Private Sub BtnDown_Click(sender As Object, e As EventArgs) Handles btnDown.Click
-        If SelectIdx < 8 Then
+        If SelectIdx < Imagedata.Count - 1 Then
             ' This inserts two below, then removes the original, so the layer swaps with the next
-            ' one. Insert needs SelectIdx + 2 to be at most Count, and SetButton disables this
-            ' button on the last layer.
+            ' one. Insert needs SelectIdx + 2 to be at most Count, so the last layer stays, and
+            ' SetButton disables this button there.
             Imagedata.Insert(SelectIdx + 2, Imagedata(SelectIdx))
             Imagedata.RemoveAt(SelectIdx)
             If SelectIdx = 0 Then
@@ -1294,8 +1296,8 @@ Public Class FormPhotoConfig
                 cPictBox.SetPictEnabled(i, Imagedata(i).Enable)
             End If
         Next
-        ' 長方形の表示
-        DrawRectangle(mSize.X0, mSize.Y0, mSize.W, mSize.L)
+        ' 長方形の表示 (none while it is cleared)
+        If mSize IsNot Nothing Then DrawRectangle(mSize.X0, mSize.Y0, mSize.W, mSize.L)
     End Sub
 
     ' ファイル名のラベル表示

@@ -54,6 +54,9 @@ Public Class FormSelectedAreaTrace
 
         Me.formViewr.ContextMenuStrip1.Enabled = True
         Me.formViewr.MenuFile.Enabled = True
+        ' A closed form no longer follows the viewer's area and zone.
+        Me.UcDataDisplay1 = Nothing
+        Me.UcSaDisplay1 = Nothing
 
     End Sub
 

@@ -88,21 +88,23 @@ Public Class ImageBaseN
         ByteUnit = 4
         ByteSize = ByteBuff.Length
         ' Stride is derived from the buffer size. For example, a 400-byte buffer with 10 rows
-        ' gives 40.
-        ByteStride = ByteSize / ImageHeightValue
+        ' gives 40. An empty source has no rows and a stride of 0.
+        ByteStride = If(ImageHeightValue = 0, 0, ByteSize / ImageHeightValue)
     End Sub
 
+    ''' <summary>
+    ''' The image reads from a copy of the file's bytes, which it keeps for its whole life, so the
+    ''' file itself stays free.
+    ''' </summary>
     Public Shared Function CreateImage(filename As String) As Image
-        Dim st As New System.IO.FileStream(filename, IO.FileMode.Open, IO.FileAccess.Read)
+        Dim st As New System.IO.MemoryStream(System.IO.File.ReadAllBytes(filename))
         Dim im As Image = Image.FromStream(st)
-        st.Close()
 
         Return im
     End Function
     ''' <summary>
     ''' LockBits converts any source format to 4 bytes per pixel. For example, 10x3 pixels gives a
-    ''' stride of 40 and 120 bytes. Any exception is swallowed, so fields set before the failure
-    ''' stay changed.
+    ''' stride of 40 and 120 bytes. A failure is passed on to the caller.
     ''' </summary>
     Public Sub GetBinaryData(imageObj As Bitmap)
         Dim bmpList As Imaging.BitmapData = Nothing
@@ -120,7 +122,7 @@ Public Class ImageBaseN
             System.Runtime.InteropServices.Marshal.Copy(bmpList.Scan0, ByteBuffValue, 0, ByteSize)
             imageObj.UnlockBits(bmpList)
         Catch ex As Exception
-
+            Throw
         End Try
     End Sub
     ''' <summary>

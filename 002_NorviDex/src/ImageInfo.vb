@@ -209,7 +209,9 @@ Public Class ImageInfo
 		' ImageData must be filled before Calc, which reads its size and pixels. ImageFile_
 		' must already be set.
 		ImageData_ = New ImageBaseN
-		ImageBitmap_ = New Bitmap(ImageBaseN.CreateImage(ImageFile_))
+		Using src As Image = ImageBaseN.CreateImage(ImageFile_)
+			ImageBitmap_ = New Bitmap(src)
+		End Using
 		ImageData_.GetBinaryData(ImageBitmap_)
 		Calc()
 	End Sub
@@ -221,7 +223,10 @@ Public Class ImageInfo
 		' do not accumulate. For example, a width of 640 px with SizeW 0.5 gives 320 px. A
 		' result of zero pixels makes New Bitmap throw. ReadImage must have run first, so that
 		' ImageData exists.
-		Dim Bmp As Bitmap = New Bitmap(ImageBaseN.CreateImage(ImageFile_))
+		Dim Bmp As Bitmap
+		Using src As Image = ImageBaseN.CreateImage(ImageFile_)
+			Bmp = New Bitmap(src)
+		End Using
 		Dim BmpW, W, BmpH, H As Integer
 		Dim img As Bitmap
 		Dim g As Graphics
@@ -294,7 +299,9 @@ Public Class ImageInfo
 		Dim ImgBin As New ImageBaseN
 		' Results go into a fresh buffer, so ImageData keeps the source pixels and Calc can be
 		' rerun with new settings.
-		ImgBin.GetBinaryData(New Bitmap(ImageData_.ImageWidth, ImageData_.ImageHeight))
+		Using blank As New Bitmap(ImageData_.ImageWidth, ImageData_.ImageHeight)
+			ImgBin.GetBinaryData(blank)
+		End Using
 		Dim cl As ImageBaseN.PixelData
 		cl.Clr32 = TransparentColor.ToArgb
 		Dim tacc As Integer = TransparentAccuracyValue

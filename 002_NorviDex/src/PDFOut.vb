@@ -202,6 +202,8 @@ Public Class PDFOut
         d.SetLineDash(Styl, 0)
         d.LineTo(PointX(XEmm), PointY(YEmm))
         d.Stroke()
+        ' Later lines are solid again.
+        d.SetLineDash(0)
     End Sub
     Public Sub DrawLineV(ByVal Xmm As Single, ByVal Ymm As Single, ByVal Hmm As Single, ByVal LineColor As Color, Optional ByVal LineWidth As Single = 1.0#)
         DrawLine(Xmm, Ymm, Xmm, Ymm + Hmm, LineColor, LineWidth)
@@ -270,9 +272,10 @@ Public Class PDFOut
 
         Dim bytes As New MemoryStream : ImgDat.Save(bytes, Drawing.Imaging.ImageFormat.Bmp)
         Dim img As Image = Image.GetInstance(bytes.ToArray())
-        ' Example: Wmm 25.4, DpiX 96 and a 480 px wide image give 1 * 96 * 50 / 480 = 10 percent.
-        Dim fx As Single = CType(Wmm / 25.4 * img.DpiX * 50 / ImgDat.Width, Single)
-        Dim fy As Single = CType(Hmm / 25.4 * img.DpiY * 50 / ImgDat.Height, Single)
+        ' The image's own size is one point a pixel. Example: Wmm 25.4 (72 pt) and a 480 px wide
+        ' image give 1 * 72 * 100 / 480 = 15 percent.
+        Dim fx As Single = CType(Wmm / 25.4 * 72 * 100 / ImgDat.Width, Single)
+        Dim fy As Single = CType(Hmm / 25.4 * 72 * 100 / ImgDat.Height, Single)
         ' The absolute position is the image's lower-left corner, so the image extends upward from
         ' Ymm.
         img.SetAbsolutePosition(PointX(Xmm), PointY(Ymm))

@@ -16,8 +16,9 @@ Public Class XmlReadWriter
             Throw
         End Try
         Try
-            ret = CType(xmlSer.Deserialize(rfs), AppConfig)
+            ret = xmlSer.Deserialize(rfs)
         Catch ex As Exception
+            rfs.Dispose()
             Throw
         End Try
         rfs.Close()
@@ -38,6 +39,7 @@ Public Class XmlReadWriter
         Try
             xmlSer.Serialize(rfs, obj)
         Catch ex As Exception
+            rfs.Dispose()
             Throw
         End Try
         rfs.Close()

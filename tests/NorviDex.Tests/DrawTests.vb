@@ -36,6 +36,19 @@ Public Class DrawTests
             Assert.Equal(Color.Red.ToArgb(), map.GetPixel(3 * 4 + 1, 2 * 4 + 1).ToArgb())
             Assert.Equal(Color.Blue.ToArgb(), map.GetPixel(1, 1).ToArgb())
         End Using
+        ' Hold mode takes its grid from the measurement data and subtracts in the same order.
+        For Each d In {a, c}
+            d.Settings.Band.MeasMode = 1
+            d.MeasData = New ClassMeasDataList(2, 2, 1)
+            d.MeasData.Add(0, 0, 0, New ClassMeasData(-50, 100))
+            d.MeasData.Add(1, 0, 0, New ClassMeasData(-50, 100))
+        Next
+        c.MeasData.Add(0, 0, 0, New ClassMeasData(-40, 100))
+        Using map = CType(ClassDrawNoise.CreateChart(0, 4, bar, a, c, False), Bitmap)
+            Assert.Equal(New Size(8, 4), map.Size)
+            Assert.Equal(bar.GetColor(10).ToArgb(), map.GetPixel(1, 1).ToArgb())
+            Assert.Equal(bar.GetColor(0).ToArgb(), map.GetPixel(5, 1).ToArgb())
+        End Using
     End Sub
 
     <Fact>
@@ -89,12 +102,20 @@ Public Class DrawTests
         Using img As New Bitmap(40, 30)
             pdf.DrawSetImage(img, 10, 100, 40, 30)
         End Using
+        pdf.DrawDashLine(0, 0, 50, 0, {3, 2}, Color.Black)
+        pdf.DrawLineH(0, 10, 50)
         pdf.PdfClose()
         Dim text As String = IO.File.ReadAllText(file, System.Text.Encoding.ASCII)
+        Dim page As String = System.Text.Encoding.ASCII.GetString(New iTextSharp.text.pdf.PdfReader(file).GetPageContent(1))
         IO.File.Delete(file)
         Assert.StartsWith("%PDF", text)
         Assert.Contains("/Subtype/Image", text.Replace(" ", ""))
         Assert.Contains("/Width 40", text)
+        ' The image is as large as asked: 40 by 30 mm is 113.4 by 85 points.
+        Dim matrix = System.Text.RegularExpressions.Regex.Match(page, "([\d.]+) 0 0 ([\d.]+) [\d.]+ [\d.]+ cm")
+        Assert.Equal({"113.39", "85.04"}, {matrix.Groups(1).Value, matrix.Groups(2).Value})
+        ' A line after a dashed one is solid.
+        Assert.True(page.LastIndexOf("[] 0 d") > page.IndexOf("[3 2] 0 d"), page)
     End Sub
 
     <Fact>

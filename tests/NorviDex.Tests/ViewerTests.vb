@@ -68,6 +68,13 @@ Public Class ViewerTests
             Assert.Equal(-10.0, again.UcGradientBarToolSet1.MaximumValue)
             Assert.True(again.UcGradientBarToolSet1.Checked)
         End Using
+        ' The settings reader reads whatever type it is given.
+        XmlReadWriter.Write(New List(Of String) From {"kept"}, "other.xml", GetType(List(Of String)))
+        Assert.Equal({"kept"}, CType(XmlReadWriter.Read("other.xml", GetType(List(Of String))), List(Of String)))
+        ' A settings file that cannot be read is let go again.
+        File.WriteAllText("broken.bin", "not settings")
+        Assert.ThrowsAny(Of Exception)(Function() BinaryReadWriter.Read("broken.bin"))
+        File.Open("broken.bin", FileMode.Open, FileAccess.ReadWrite, FileShare.None).Dispose()
     End Sub
 
     <Fact>
@@ -289,6 +296,36 @@ Public Class ViewerTests
         Assert.False(viewer.MenuSave.Enabled)
         viewer.MenuExit.PerformClick()
         Assert.False(viewer.Visible)
+    End Sub
+
+    <Fact>
+    Public Sub CsvExportWritesAFilePerAngleAndPositionAndItsCloseBoxStopsIt()
+        Dim dir As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
+        ' The window closes itself when the export ends.
+        Answer(Sub() FormExportCSV.CreateAndShowdialog(viewer, "board.dat", Sample.Data(), dir), Sub(d) Pump(0))
+        Assert.Equal(30, Directory.GetFiles(Path.Combine(dir, "angle_90")).Length)
+        Assert.Contains("130.000000,-30.00", File.ReadAllLines(Path.Combine(dir, "angle_0", "X0003Y0002R0000.csv")))
+        ' Closing the window while a long export runs stops it instead of leaving it writing to a closed window.
+        Dim large = Sample.Data()
+        large.TraceData = New ClassTraceDataList(2, 40, 40, 3)
+        For i As Integer = 0 To 3199
+            large.TraceData.Add(i Mod 40, (i \ 40) Mod 40, i \ 1600, "1,2,3")
+        Next
+        Directory.Delete(dir, True)
+        Answer(Sub() FormExportCSV.CreateAndShowdialog(viewer, "large.dat", large, dir), Sub(d) d.Close())
+        Pump(300)
+        Assert.InRange(Directory.GetFiles(dir, "*.csv", SearchOption.AllDirectories).Length, 1, 3199)
+        Directory.Delete(dir, True)
+    End Sub
+
+    <Fact>
+    Public Sub AllSpectrumOfDataWithoutTracesHasNothingToSearch()
+        Dim data = Sample.Data()
+        data.TraceData = Nothing
+        Using f As New FormAllSpectrum()
+            f.SetData(data)
+            Raise(All(f).OfType(Of SaDisplayLib.TraceGraph)().Single(), "OnChanged", New SaDisplayLib.SaDisplayEventArgs(50000000, 90000000, 2, 6))
+        End Using
     End Sub
 
     ''' <summary>How many jobs the print system holds or has done.</summary>
