@@ -80,8 +80,9 @@ Public Class ClassControlSA
 
 #Region "Properties - AbortSA"
     Public Sub AbortSA()
-        AbortSA_ = True
+        ' The abort command goes out before the flag, which skips every later command.
         ExecCommand(SaDef.TRIGABORT)
+        AbortSA_ = True
     End Sub
 #End Region
 
@@ -1144,9 +1145,9 @@ Public Class ClassControlSA
                 ExecCommand(SaDef.MKRLEVEL)
                 LevelDbm = NVal(readString)
             Else
-                ' Simulated peaks fall between FreqStart and FreqStop, at a level 20 to 50 below
-                ' the reference.
-                FreqHz = CDbl(saParameter.FreqStart) + (CDbl(saParameter.FreqStop) - CDbl(saParameter.FreqStart)) * Rnd()
+                ' Simulated peaks fall between FreqStart and FreqStop (given in MHz), in Hz, at a
+                ' level 20 to 50 below the reference.
+                FreqHz = (CDbl(saParameter.FreqStart) + (CDbl(saParameter.FreqStop) - CDbl(saParameter.FreqStart)) * Rnd()) * 1000000
                 LevelDbm = CDbl(saParameter.ReferenceLevelDbm) - 20 - Rnd() * 30
             End If
             ' The correction is applied in both live and simulated modes.
@@ -1210,11 +1211,11 @@ Public Class ClassControlSA
         Try
             If LiveMode Then
                 ' This rewrites the shared definition's GETTRACE in place ("TRACE1" with Idx 2
-                ' becomes "TRACE2"). The change persists in SaDef, so later calls and the Double()
-                ' overload use the rewritten commands.
+                ' becomes "TRACE2", whatever trace it named before). The change persists in SaDef,
+                ' so later calls and the Double() overload use the rewritten commands.
                 For i As Integer = 0 To Me.SaDef.GETTRACE.Length - 1
                     If Me.SaDef.GETTRACE(i).Contains("TRACE") Then
-                        Dim wk As String = Me.SaDef.GETTRACE(i).Replace("TRACE1", "TRACE")
+                        Dim wk As String = System.Text.RegularExpressions.Regex.Replace(Me.SaDef.GETTRACE(i), "TRACE\d", "TRACE")
                         Me.SaDef.GETTRACE(i) = wk.Replace("TRACE", "TRACE" + Idx.ToString())
                     End If
                 Next
@@ -1248,6 +1249,7 @@ Public Class ClassControlSA
         If StrAry.Length < CInt(Me.saParameter.TracePoint) - 1 Then
             Me.readString = "Error"
             Me.traceData = New Double() {}
+            Exit Sub
         End If
 
         Dim MaxTpoints As Integer = StrAry.Length - 1
@@ -1259,7 +1261,7 @@ Public Class ClassControlSA
                 ' Correction is skipped when none is set or it has fewer entries than the
                 ' response. An unparsable point is logged and keeps the previous point's value,
                 ' -100 for the first.
-                If Me.CorrectData Is Nothing OrElse (MaxTpoints > Me.CorrectData.Length) Then
+                If Me.CorrectData Is Nothing OrElse (MaxTpoints >= Me.CorrectData.Length) Then
                     tmpLevel = CDbl(StrAry(Idx))
                 Else
                     tmpLevel = CDbl(StrAry(Idx)) - Me.CorrectData(Idx)
@@ -1289,6 +1291,7 @@ Public Class ClassControlSA
         If StrAry.Length < CInt(Me.saParameter.TracePoint) - 1 Then
             Me.readString = "Error"
             Me.traceData = New Double() {}
+            Exit Sub
         End If
 
         Dim MaxTPoints As Integer = StrAry.Length - 1
@@ -1479,6 +1482,7 @@ Public Class ClassControlSA
         If StrAry.Length < CInt(Me.saParameter.TracePoint) - 1 Then
             Me.readString = "Error"
             Me.traceData = New Double() {}
+            Exit Sub
         End If
 
         Dim MaxTpoints As Integer = StrAry.Length - 1

@@ -5,7 +5,8 @@ Public Class ControlSaAddress
     Private SaParameter As ClassSaParameter
 
     Private Sub ControlSaAddress_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
-        RbGpib.Checked = True
+        ' GPIB is the default; an interface already shown from SaCond stays chosen.
+        If Not (RbLan.Checked OrElse RbUSB.Checked) Then RbGpib.Checked = True
     End Sub
 
     ''' <summary>

@@ -144,8 +144,9 @@ Public Class DriverBase
             Catch e As Exception
                 Dim nErr As Integer = Err.Number
                 DbLog_.Write("★★　ClassDriverBase.Open_ - Error " & nErr, Logging.Level.Errs)
-                ' Clearing the session keeps IsOpen false after a failed open. The bare Throw
-                ' passes the original exception on to the caller.
+                ' A session opened before the failure is closed, and clearing it keeps IsOpen false
+                ' after a failed open. The bare Throw passes the original exception on to the caller.
+                VisaSession?.Close()
                 VisaSession = Nothing
                 Throw
             End Try

@@ -202,7 +202,7 @@ Partial Friend Class Form1
             Dim rstrArray As String() = rcsv.Split(","c)
             IO.File.WriteAllLines("Temp.csv", rstrArray, System.Text.Encoding.Default)
         Catch ex As Exception
-
+            tbMsg.AppendText("Error ! " + ex.Message + vbCrLf)
         End Try
     End Sub
 

@@ -38,12 +38,13 @@ Public Class FormFreq
         If Decimal.TryParse(str, val) = False Then
             Try
                 Dim unitLength As Integer = 3
-                ' Strip the unit: two characters for Hz, three otherwise. If parsing fails, val
-                ' stays 0.
-                If Frequency.Parse(str).Hz < 1000 Then unitLength = 2
+                ' Strip the unit: two characters for Hz (a digit before it), three otherwise.
+                ' Text that still does not parse leaves the dialog open.
+                If Char.IsDigit(str, str.Length - 3) Then unitLength = 2
                 str = str.Remove(str.Length - unitLength, unitLength) '数字とドットだけを残す
-                Decimal.TryParse(str, val)
+                If Not Decimal.TryParse(str, val) Then Return
             Catch ex As Exception
+                Return
             End Try
         End If
         ' Button order sets the multiplier 1000^index, e.g. 1.5 with MHz gives 1.5 × 1000000 =

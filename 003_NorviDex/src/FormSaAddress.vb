@@ -24,7 +24,12 @@ Partial Friend Class FormSaAddress
         '親ディレクトリと兄弟SaDefineディレクトリを検索
         Dim foundpath As String = String.Empty
 
-        Dim dirs As DirectoryInfo() = searchDir.GetDirectories(FindDirName, SearchOption.AllDirectories)
+        Dim dirs As DirectoryInfo() = Nothing
+        Try
+            dirs = searchDir.GetDirectories(FindDirName, SearchOption.AllDirectories)
+        Catch ex As UnauthorizedAccessException
+            ' A folder that may not be read ends the search, and the user is asked instead.
+        End Try
         If dirs Is Nothing OrElse dirs.Length = 0 Then
             '見つからなかったらユーザー尋問
             Using folderDiag As New FolderBrowserDialog

@@ -228,13 +228,17 @@ Friend Class FormSaContLib
         tbMsg.AppendText(str + vbCrLf)
         ' When LiveMode is off, the query text is echoed. When live, the instrument's reply is
         ' shown.
-        If Not ContSA.LiveMode() Then
-            str = ":SYST:ERR?"
-            tbMsg.AppendText(str + vbCrLf)
-        Else
-            str = ContSA.QueryStr(":SYST:ERR?")
-            tbMsg.AppendText(str + vbCrLf)
-        End If
+        Try
+            If Not ContSA.LiveMode() Then
+                str = ":SYST:ERR?"
+                tbMsg.AppendText(str + vbCrLf)
+            Else
+                str = ContSA.QueryStr(":SYST:ERR?")
+                tbMsg.AppendText(str + vbCrLf)
+            End If
+        Catch ex As Exception
+            tbMsg.AppendText("Error ! " + ex.Message() + vbCrLf)
+        End Try
     End Sub
 
     ''' <summary>

@@ -17,8 +17,8 @@ Public Class SaContUtil
             ' The path is stored before the scan, so it is kept even when listing that folder
             ' fails.
             _systemFileDirectory = value
-            ' A failure while listing the folder or loading any definition file is swallowed, and
-            ' the previous arrays stay in place.
+            ' A failure while listing the folder or loading any definition file leaves no
+            ' definitions, so nothing of the previous folder is taken as this one's.
             Try
                 Dim saDefPathArray As String() = System.IO.Directory.GetFiles(value, "*.sa?")
                 ' Only definitions that were read (they have a Name) and whose Version does not
@@ -32,6 +32,8 @@ Public Class SaContUtil
                 SaNameArray = Array.ConvertAll(Of ClassSaDefine, String)(SaDefineArray,
                     Function(saDef As ClassSaDefine) saDef.Name)
             Catch ex As Exception
+                SaDefineArray = New ClassSaDefine() {}
+                SaNameArray = New String() {}
             End Try
         End Set
     End Property

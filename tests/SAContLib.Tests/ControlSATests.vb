@@ -104,6 +104,7 @@ Public Class ControlSATests
 
     <Fact>
     Public Sub GetTraceReturnsExactlyTheTracePoints()
+        File.AppendAllText(replyFile, ":TRAC? TRACE2=-10,-20" & vbLf)
         sa.Open()
         sa.Setup()
         Dim trace() As Double = Nothing
@@ -113,6 +114,12 @@ Public Class ControlSATests
         Dim text As String = ""
         sa.GetTrace(text, 1)
         Assert.Equal("-70.0,-60.0,-50.0,-40.0,-30.0,-40.0,-50.0,-60.0,-70.0,-80.0,-90.0", text)
+        ' A reply shorter than the trace points is an error, not a trace.
+        sa.GetTrace(text, 2)
+        Assert.Equal("Error", text)
+        ' Trace 1 is asked for again after trace 2.
+        sa.GetTrace(text, 1)
+        Assert.StartsWith("-70.0,-60.0", text)
     End Sub
 
     <Fact>
@@ -128,6 +135,10 @@ Public Class ControlSATests
         sa.Open()
         sa.Sweep()
         Assert.Equal({":INIT:IMM", "*OPC?"}, Instrument.Written.ToArray())
+        ' Abort sends the instrument its abort command.
+        sa.SaDef.TRIGABORT = "WRI :ABOR"
+        sa.AbortSA()
+        Assert.Equal(":ABOR", Instrument.Written.Last())
     End Sub
 
     <Fact>

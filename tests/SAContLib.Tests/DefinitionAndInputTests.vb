@@ -28,7 +28,11 @@ Public Class DefinitionAndInputTests
         File.WriteAllText(Path.Combine(dir, "b.sab"), "not a definition")
         ' A definition newer than this library is left out too.
         File.WriteAllText(Path.Combine(dir, "c.sat"), "MODELNAME=Newer" & vbLf & "VERSION=99999")
+        ' So is one with a line it cannot read.
+        File.WriteAllText(Path.Combine(dir, "d.sat"), "MODELNAME=Broken" & vbLf & "FREQ=1,MHz")
         Assert.Equal({"Stand-in SA"}, SaContUtil.GetSaNames(dir))
+        ' A folder that cannot be listed has no definitions, not the last folder's.
+        Assert.Empty(SaContUtil.GetSaNames(Path.Combine(dir, "missing")))
         Directory.Delete(dir, True)
     End Sub
 
@@ -74,6 +78,23 @@ Public Class DefinitionAndInputTests
             timer.Dispose()
             Assert.Equal({"50", "0|3GHz"}, shown)
             Assert.Equal("3GHz", ctl.numericStop.Text)
+        End Using
+        ' A unit button takes the number of a text that ends in another unit.
+        Using f As New FormFreq(0, 0, 3000000000L, "Stop")
+            f.txtValue.Text = "1500Hz"
+            f.UnitButton_Click(f.Controls.Find("btnkHz", True).Single(), EventArgs.Empty)
+            Assert.Equal(1500000L, f.Hz)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AddressControlKeepsTheInterfaceItIsGiven()
+        Using host As New Form(), ctl As New ControlSaAddress()
+            ctl.SaDef = New ClassSaDefine(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "SaDefine", "StandInSA.sat"))
+            ctl.SaCond = New ClassSaParameter With {.InterfaceType = "LAN", .Addr = "127.0.0.1"}
+            host.Controls.Add(ctl)
+            host.Show()
+            Assert.Equal("LAN", ctl.SaCond.InterfaceType)
         End Using
     End Sub
 
