@@ -42,9 +42,8 @@ namespace SaDisplayLib
             var existFile = false;
             for (var i = 0; i <= winpos.Length - 1; i++)
             {
-                // Substring match, so a form whose name is contained in another form's line, or
-                // any other field, can take over that line; the first hit wins.
-                if (winpos[i].Contains(form.Name))
+                // A line is the form's when its first field is the form's name.
+                if (winpos[i].StartsWith(form.Name + ","))
                 {
                     existFile = true;
                     winpos[i] = str;
@@ -77,7 +76,7 @@ namespace SaDisplayLib
                     winpos = File.ReadAllLines(Fname, Encoding.Default);
                 foreach (var line in winpos)
                 {
-                    if (line.Contains(form.Name))
+                    if (line.StartsWith(form.Name + ","))
                     {
                         var data = line.Split(',');
                         switch (data[1])

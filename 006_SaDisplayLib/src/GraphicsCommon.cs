@@ -48,10 +48,10 @@ namespace SaDisplayLib
             var x = point.X; var y = point.Y;
 
             if (param != null && !param.AutoAtt)
-                g.DrawString(Ast, fontB, brush, 0, y);
+                g.DrawString(Ast, fontB, brush, x, y);
             // A star marks Ref when the displayed reference differs from the param's value.
             if (param != null && (decimal)param.Ref != refference)
-                g.DrawString(Ast, fontB, brush, 0, y + height);
+                g.DrawString(Ast, fontB, brush, x, y + height);
 
             x += width;
             g.DrawString(Att, fontB, brush, x, y);
@@ -79,7 +79,7 @@ namespace SaDisplayLib
             x += width + Math.Max(g.MeasureString(RBW, fontB).Width, g.MeasureString(VBW, fontB).Width);
             g.DrawString(rbwV, font, brush, x, y);
             g.DrawString(vbwV, font, brush, x, y + height);
-
+            fontB.Dispose();
 
             // Two rows are drawn, so callers can offset following content by this height.
             return (height * 2);

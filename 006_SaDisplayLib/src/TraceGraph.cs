@@ -161,14 +161,14 @@ namespace SaDisplayLib
         }
         /// <summary>
         /// Sets the window by index with no rounding. When Param is set, it throws unless 0 &lt;=
-        /// start &lt;= stop &lt; SweepPoints.
+        /// start &lt;= stop &lt; SweepPoints; without it the window is cleared.
         /// </summary>
         public void SetFreqAxis(int startSweepPoint, int stopSweepPoint)
         {
             if (Param == null)
             {
                 startHz = stopHz = startIndex = stopIndex = 0;
-
+                return;
             }
             else
             {
@@ -196,6 +196,8 @@ namespace SaDisplayLib
 
         protected override void OnGestureBegin(GestureEventArgs e)
         {
+            // A new pinch starts from its own first distance.
+            oldDistance = 0;
             base.OnGestureBegin(e);
         }
         /// <summary>
@@ -457,10 +459,10 @@ namespace SaDisplayLib
             {
                 var freqDiff = GetFreq(point.X) - GetFreq(startPoint.X);
 
-                // The drag is converted into whole sweep points. The start X advances only when
-                // the window moves, so motion smaller than one step accumulates. A zero step is
-                // forced to 1 to avoid division by zero.
-                long d_lineFreq = (Param.StopHz - Param.StartHz) / (Param.SweepPoints - 1);    // Frequency step of one sweep point
+                // The drag is converted into whole sweep points (of time in zero span). The start X
+                // advances only when the window moves, so motion smaller than one step accumulates.
+                // A zero step is forced to 1 to avoid division by zero.
+                long d_lineFreq = (index2Freq(Param.SweepPoints - 1) - index2Freq(0)) / (Param.SweepPoints - 1);    // Frequency step of one sweep point
                 if (d_lineFreq == 0)
                 {
                     d_lineFreq = 1;

@@ -115,6 +115,12 @@ public class TraceGraphTests : IDisposable
         // A new Param shows its full span again.
         graph.Param = new Param { StartHz = 10000000, StopHz = 20000000 };
         Assert.Equal(new[] { 10000000L, 20000000L }, new[] { graph.Start, graph.Stop });
+        // Without a Param there is no window.
+        using (var bare = new Probe())
+        {
+            bare.SetFreqAxis(2, 5);
+            Assert.Equal(new[] { 0L, 0L }, new[] { bare.Start, bare.Stop });
+        }
     }
 
     [Fact]
