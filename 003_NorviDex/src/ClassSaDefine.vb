@@ -122,6 +122,7 @@ Public Class ClassSaDefine
             Exit Sub
         End If
         DefFileName = DefFile
+        Dim fs As System.IO.FileStream = Nothing
         Try
             ' These resets stay in effect if deserialization fails and the text reader takes over,
             ' because the text reader only sets keys that appear in the file.
@@ -129,97 +130,98 @@ Public Class ClassSaDefine
             ReDim TrigMode(-1)
             Me.TrigRetryL.Stp = ""
             Me.NoControl = False
-            Using fs As New System.IO.FileStream(DefFile, System.IO.FileMode.Open, System.IO.FileAccess.Read)
-                Dim bf As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter
-                ' Simple style names assemblies without their version. The binder matches on type name
-                ' only and ignores assemblyName.
-                bf.AssemblyFormat = System.Runtime.Serialization.Formatters.FormatterAssemblyStyle.Simple
-                bf.FilterLevel = System.Runtime.Serialization.Formatters.TypeFilterLevel.Low
-                ' Only ClassSaDefine and saData type names resolve. Any other type name throws, which
-                ' the Catch below turns into a text read of the same file.
-                bf.Binder = New SaDefineBinder
-                Dim Data As Object = bf.Deserialize(fs)
-                ' DefFileName is not taken from the file, so it keeps the path passed in. A payload
-                ' that is not a ClassSaDefine fails this cast and also ends in the text read.
-                Me.Name = CType(Data, ClassSaDefine).Name
-                Me.Inteface = CType(Data, ClassSaDefine).Inteface
-                Me.NoControl = CType(Data, ClassSaDefine).NoControl
-                Me.Freq = CType(Data, ClassSaDefine).Freq
-                Me.Ref = CType(Data, ClassSaDefine).Ref
-                Me.Att = CType(Data, ClassSaDefine).Att
-                Me.Rbw = CType(Data, ClassSaDefine).Rbw
-                Me.Vbw = CType(Data, ClassSaDefine).Vbw
+            fs = New System.IO.FileStream(DefFile, System.IO.FileMode.Open, System.IO.FileAccess.Read)
+            Dim bf As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter
+            ' Simple style names assemblies without their version. The binder matches on type name
+            ' only and ignores assemblyName.
+            bf.AssemblyFormat = System.Runtime.Serialization.Formatters.FormatterAssemblyStyle.Simple
+            bf.FilterLevel = System.Runtime.Serialization.Formatters.TypeFilterLevel.Low
+            ' Only ClassSaDefine and saData type names resolve. Any other type name throws, which
+            ' the Catch below turns into a text read of the same file.
+            bf.Binder = New SaDefineBinder
+            Dim Data As Object = bf.Deserialize(fs)
+            ' DefFileName is not taken from the file, so it keeps the path passed in. A payload
+            ' that is not a ClassSaDefine fails this cast and also ends in the text read.
+            Me.Name = CType(Data, ClassSaDefine).Name
+            Me.Inteface = CType(Data, ClassSaDefine).Inteface
+            Me.NoControl = CType(Data, ClassSaDefine).NoControl
+            Me.Freq = CType(Data, ClassSaDefine).Freq
+            Me.Ref = CType(Data, ClassSaDefine).Ref
+            Me.Att = CType(Data, ClassSaDefine).Att
+            Me.Rbw = CType(Data, ClassSaDefine).Rbw
+            Me.Vbw = CType(Data, ClassSaDefine).Vbw
 
-                Me.SwTim = CType(Data, ClassSaDefine).SwTim
-                Me.SwCnt = CType(Data, ClassSaDefine).SwCnt
-                Me.Points = CType(Data, ClassSaDefine).Points
-                Me.BwStep = CType(Data, ClassSaDefine).BwStep
-                Me.BwStepA = CType(Data, ClassSaDefine).BwStepA
+            Me.SwTim = CType(Data, ClassSaDefine).SwTim
+            Me.SwCnt = CType(Data, ClassSaDefine).SwCnt
+            Me.Points = CType(Data, ClassSaDefine).Points
+            Me.BwStep = CType(Data, ClassSaDefine).BwStep
+            Me.BwStepA = CType(Data, ClassSaDefine).BwStepA
 
-                Me.Det = CType(Data, ClassSaDefine).Det
-                Me.TrcMode = CType(Data, ClassSaDefine).TrcMode
-                Me.TrcMode_Auto = CType(Data, ClassSaDefine).TrcMode_Auto
-                Me.PrAmp = CType(Data, ClassSaDefine).PrAmp
-                Me.AddCmd = CType(Data, ClassSaDefine).AddCmd
-                Me.CmdInit = CType(Data, ClassSaDefine).CmdInit
+            Me.Det = CType(Data, ClassSaDefine).Det
+            Me.TrcMode = CType(Data, ClassSaDefine).TrcMode
+            Me.TrcMode_Auto = CType(Data, ClassSaDefine).TrcMode_Auto
+            Me.PrAmp = CType(Data, ClassSaDefine).PrAmp
+            Me.AddCmd = CType(Data, ClassSaDefine).AddCmd
+            Me.CmdInit = CType(Data, ClassSaDefine).CmdInit
 
-                Me.FreqA = CType(Data, ClassSaDefine).FreqA
-                Me.FreqB = CType(Data, ClassSaDefine).FreqB
-                Me.FreqC = CType(Data, ClassSaDefine).FreqC
-                Me.FreqSPAN = CType(Data, ClassSaDefine).FreqSPAN
-                Me.REFSET = CType(Data, ClassSaDefine).REFSET
-                Me.REFAUTO = CType(Data, ClassSaDefine).REFAUTO
-                Me.ATTSET = CType(Data, ClassSaDefine).ATTSET
-                Me.ATTAUTO = CType(Data, ClassSaDefine).ATTAUTO
-                Me.RBWSET = CType(Data, ClassSaDefine).RBWSET
-                Me.RBWAUTO = CType(Data, ClassSaDefine).RBWAUTO
-                Me.VBWSET = CType(Data, ClassSaDefine).VBWSET
-                Me.VBWAUTO = CType(Data, ClassSaDefine).VBWAUTO
-                Me.SWTSET = CType(Data, ClassSaDefine).SWTSET
-                Me.SWTAUTO = CType(Data, ClassSaDefine).SWTAUTO
-                Me.POINTSET = CType(Data, ClassSaDefine).POINTSET
-                Me.PREAMPOFF = CType(Data, ClassSaDefine).PREAMPOFF
-                Me.PREAMPON1 = CType(Data, ClassSaDefine).PREAMPON1
-                Me.PREAMPON2 = CType(Data, ClassSaDefine).PREAMPON2
-                Me.SWPCONT = CType(Data, ClassSaDefine).SWPCONT
-                Me.SWPSNG = CType(Data, ClassSaDefine).SWPSNG
-                Me.SWCNTSET = CType(Data, ClassSaDefine).SWCNTSET
+            Me.FreqA = CType(Data, ClassSaDefine).FreqA
+            Me.FreqB = CType(Data, ClassSaDefine).FreqB
+            Me.FreqC = CType(Data, ClassSaDefine).FreqC
+            Me.FreqSPAN = CType(Data, ClassSaDefine).FreqSPAN
+            Me.REFSET = CType(Data, ClassSaDefine).REFSET
+            Me.REFAUTO = CType(Data, ClassSaDefine).REFAUTO
+            Me.ATTSET = CType(Data, ClassSaDefine).ATTSET
+            Me.ATTAUTO = CType(Data, ClassSaDefine).ATTAUTO
+            Me.RBWSET = CType(Data, ClassSaDefine).RBWSET
+            Me.RBWAUTO = CType(Data, ClassSaDefine).RBWAUTO
+            Me.VBWSET = CType(Data, ClassSaDefine).VBWSET
+            Me.VBWAUTO = CType(Data, ClassSaDefine).VBWAUTO
+            Me.SWTSET = CType(Data, ClassSaDefine).SWTSET
+            Me.SWTAUTO = CType(Data, ClassSaDefine).SWTAUTO
+            Me.POINTSET = CType(Data, ClassSaDefine).POINTSET
+            Me.PREAMPOFF = CType(Data, ClassSaDefine).PREAMPOFF
+            Me.PREAMPON1 = CType(Data, ClassSaDefine).PREAMPON1
+            Me.PREAMPON2 = CType(Data, ClassSaDefine).PREAMPON2
+            Me.SWPCONT = CType(Data, ClassSaDefine).SWPCONT
+            Me.SWPSNG = CType(Data, ClassSaDefine).SWPSNG
+            Me.SWCNTSET = CType(Data, ClassSaDefine).SWCNTSET
 
-                Me.TRMODE = CType(Data, ClassSaDefine).TRMODE
-                Me.DETSET = CType(Data, ClassSaDefine).DETSET
-                Me.AVEOFF = CType(Data, ClassSaDefine).AVEOFF
-                Me.ACCOUPLE = CType(Data, ClassSaDefine).ACCOUPLE
-                Me.DCCOUPLE = CType(Data, ClassSaDefine).DCCOUPLE
-                Me.EXESWEP = CType(Data, ClassSaDefine).EXESWEP
-                Me.OPC = CType(Data, ClassSaDefine).OPC
-                Me.ERR = CType(Data, ClassSaDefine).ERR
-                Me.MKRPEAK = CType(Data, ClassSaDefine).MKRPEAK
-                Me.MKRNEXT = CType(Data, ClassSaDefine).MKRNEXT
-                Me.MKRFREQSET = CType(Data, ClassSaDefine).MKRFREQSET
-                Me.MKRFREQ = CType(Data, ClassSaDefine).MKRFREQ
-                Me.MKRLEVEL = CType(Data, ClassSaDefine).MKRLEVEL
-                Me.GETTRACE = CType(Data, ClassSaDefine).GETTRACE
-                Me.GOTOLOCAL = CType(Data, ClassSaDefine).GOTOLOCAL
-                Me.Version = CType(Data, ClassSaDefine).Version
-                Me.Yobi = CType(Data, ClassSaDefine).Yobi
-                ''2200用
-                Me.Points2 = CType(Data, ClassSaDefine).Points2
-                Me.TrigMode = CType(Data, ClassSaDefine).TrigMode
-                Me.TrigSlope = CType(Data, ClassSaDefine).TrigSlope
-                Me.TrigLevel = CType(Data, ClassSaDefine).TrigLevel
-                Me.TrigRetryL = CType(Data, ClassSaDefine).TrigRetryL
-                Me.TrigDelay = CType(Data, ClassSaDefine).TrigDelay
-                Me.TrigTimout = CType(Data, ClassSaDefine).TrigTimout
-                Me.TRIGMODESET = CType(Data, ClassSaDefine).TRIGMODESET
-                Me.TRIGSLOPESET = CType(Data, ClassSaDefine).TRIGSLOPESET
-                Me.TRIGLEVELSET = CType(Data, ClassSaDefine).TRIGLEVELSET
-                Me.TRIGDELAYSET = CType(Data, ClassSaDefine).TRIGDELAYSET
-                Me.TRIGIMM = CType(Data, ClassSaDefine).TRIGIMM
-                Me.TRIGABORT = CType(Data, ClassSaDefine).TRIGABORT
-                Data = Nothing
-                fs.Close()
-            End Using
+            Me.TRMODE = CType(Data, ClassSaDefine).TRMODE
+            Me.DETSET = CType(Data, ClassSaDefine).DETSET
+            Me.AVEOFF = CType(Data, ClassSaDefine).AVEOFF
+            Me.ACCOUPLE = CType(Data, ClassSaDefine).ACCOUPLE
+            Me.DCCOUPLE = CType(Data, ClassSaDefine).DCCOUPLE
+            Me.EXESWEP = CType(Data, ClassSaDefine).EXESWEP
+            Me.OPC = CType(Data, ClassSaDefine).OPC
+            Me.ERR = CType(Data, ClassSaDefine).ERR
+            Me.MKRPEAK = CType(Data, ClassSaDefine).MKRPEAK
+            Me.MKRNEXT = CType(Data, ClassSaDefine).MKRNEXT
+            Me.MKRFREQSET = CType(Data, ClassSaDefine).MKRFREQSET
+            Me.MKRFREQ = CType(Data, ClassSaDefine).MKRFREQ
+            Me.MKRLEVEL = CType(Data, ClassSaDefine).MKRLEVEL
+            Me.GETTRACE = CType(Data, ClassSaDefine).GETTRACE
+            Me.GOTOLOCAL = CType(Data, ClassSaDefine).GOTOLOCAL
+            Me.Version = CType(Data, ClassSaDefine).Version
+            Me.Yobi = CType(Data, ClassSaDefine).Yobi
+            ''2200用
+            Me.Points2 = CType(Data, ClassSaDefine).Points2
+            Me.TrigMode = CType(Data, ClassSaDefine).TrigMode
+            Me.TrigSlope = CType(Data, ClassSaDefine).TrigSlope
+            Me.TrigLevel = CType(Data, ClassSaDefine).TrigLevel
+            Me.TrigRetryL = CType(Data, ClassSaDefine).TrigRetryL
+            Me.TrigDelay = CType(Data, ClassSaDefine).TrigDelay
+            Me.TrigTimout = CType(Data, ClassSaDefine).TrigTimout
+            Me.TRIGMODESET = CType(Data, ClassSaDefine).TRIGMODESET
+            Me.TRIGSLOPESET = CType(Data, ClassSaDefine).TRIGSLOPESET
+            Me.TRIGLEVELSET = CType(Data, ClassSaDefine).TRIGLEVELSET
+            Me.TRIGDELAYSET = CType(Data, ClassSaDefine).TRIGDELAYSET
+            Me.TRIGIMM = CType(Data, ClassSaDefine).TRIGIMM
+            Me.TRIGABORT = CType(Data, ClassSaDefine).TRIGABORT
+            Data = Nothing
+            fs.Close()
         Catch ex As Exception
+            ' The file is let go before it is read again as text.
+            fs?.Close()
             Readtext(DefFile)
         End Try
     End Sub
