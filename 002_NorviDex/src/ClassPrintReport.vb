@@ -649,21 +649,13 @@ Public Class ClassPrintReport
             bmp = bmps(jj)
             pRect = prectlist(jj)
             '必ず縦横比を保ったまま大きくする
-            wpx = pRect.Width - bmp.Width
-            hpx = pRect.Height - bmp.Height
             wrate = pRect.Width / bmp.Width
             hrate = pRect.Height / bmp.Height
 
-            ' If the image exceeds the cell in either direction, the smaller ratio fits it inside.
-            ' Otherwise it is enlarged by the smaller ratio too, so it stays inside its cell: a
-            ' 200x100 image in a 400x300 cell gives ratio 2, drawn at 400x200.
-            If (wpx < 0) OrElse (hpx < 0) Then
-                '等倍または縮小
-                ratio = Math.Min(wrate, hrate)
-            Else
-                '全体に内接(拡大)
-                ratio = Math.Min(wrate, hrate)
-            End If
+            ' The smaller ratio fits the image inside its cell, shrunk or enlarged: a 200x100 image
+            ' in a 400x300 cell gives ratio 2, drawn at 400x200.
+            '全体に内接（縮小または拡大）
+            ratio = Math.Min(wrate, hrate)
 
             xpx = Math.Floor(bmp.Size.Width * ratio)
             ypx = Math.Floor(bmp.Size.Height * ratio)

@@ -188,8 +188,6 @@ Public Class FormExportCSV
                     sw.WriteLine(freq.ToString("0.000000") & "," & val.ToString("0.00"))
                 End If
             Next
-            sw.Close()
-            sw.Dispose()
         End Using
     End Sub
     Private Sub UpdateProgress(fileName As String, nowCount As Integer)

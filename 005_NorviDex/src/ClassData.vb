@@ -4,7 +4,6 @@ Public Class ClassFileManager
             ' The binder lets the file make only the types that a data file holds.
             Dim bf As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter With {.Binder = New DataFileBinder}
             Dim retobj As Object  = bf.Deserialize(fs)
-            fs.Close()
             Return retobj
         End Using
     End Function
@@ -12,7 +11,6 @@ Public Class ClassFileManager
         Using fs As New IO.FileStream(path, IO.FileMode.Create, IO.FileAccess.Write)
             Dim bf As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter
             bf.Serialize(fs, obj)
-            fs.Close()
         End Using
     End Sub
 
