@@ -11,7 +11,7 @@ internal struct ScaleColorNum
     /// Reflects over the public static fields and returns them sorted by stored value, giving 7,
     /// 15, 31, 63, 127, 255.
     /// </summary>
-    public static ScaleColorNum[] Items { get { return typeof(ScaleColorNum).GetFields(BindingFlags.Static | BindingFlags.Public).Where((FieldInfo field) => field.ReflectedType == typeof(ScaleColorNum)).Select(field => new { field, obj = (ScaleColorNum)field.GetValue(null) }).OrderBy(d => d.obj.Value).Select(d => d.obj).ToArray(); } }
+    public static ScaleColorNum[] Items { get { return typeof(ScaleColorNum).GetFields(BindingFlags.Static | BindingFlags.Public).Where(field => field.ReflectedType == typeof(ScaleColorNum)).Select(field => (ScaleColorNum)field.GetValue(null)).OrderBy(item => item.Value).ToArray(); } }
     public static readonly ScaleColorNum N008 = new ScaleColorNum(7);
     public static readonly ScaleColorNum N016 = new ScaleColorNum(15);
     public static readonly ScaleColorNum N032 = new ScaleColorNum(31);

@@ -131,14 +131,14 @@ namespace Chart
             rate = Math.Max(0, rate);
             rate = Math.Min(1, rate);
             double indexBase = (ColorArray.Length - 1) * rate;
-            int ii = (int)Math.Floor(indexBase);
-            int j = (int)Math.Ceiling(indexBase);
+            int lower = (int)Math.Floor(indexBase);
+            int upper = (int)Math.Ceiling(indexBase);
             // Fractional part of the index is the blend weight; index 1.25 mixes 75% of colour 1
             // with 25% of colour 2.
-            var alpha = (ii == j) ? 0 : indexBase % 1;
-            var c1 = ColorArray[ii];
-            var c2 = ColorArray[j];
-            return Color.FromArgb(Alpha, (int)(c1.R + ((c2.R - c1.R) * alpha)), (int)(c1.G + ((c2.G - c1.G) * alpha)), (int)(c1.B + ((c2.B - c1.B) * alpha)));
+            var weight = (lower == upper) ? 0 : indexBase % 1;
+            var c1 = ColorArray[lower];
+            var c2 = ColorArray[upper];
+            return Color.FromArgb(Alpha, (int)(c1.R + ((c2.R - c1.R) * weight)), (int)(c1.G + ((c2.G - c1.G) * weight)), (int)(c1.B + ((c2.B - c1.B) * weight)));
         }
     }
 }

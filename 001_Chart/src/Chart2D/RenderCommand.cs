@@ -73,19 +73,19 @@ namespace Chart2D
 
                     Color[] colorTmp = new Color[width];
 
-                    // ol remembers the last source row so a repeated row reuses colorTmp without
+                    // lastRow remembers the last source row so a repeated row reuses colorTmp without
                     // recomputing colours.
-                    for (int iy = 0, ol = -1; iy < height; iy++)
+                    for (int iy = 0, lastRow = -1; iy < height; iy++)
                     {
-                        var imgOY = (int)Math.Round((iy) * unitY);
-                        if (ol != imgOY)
+                        var imgOY = (int)Math.Round(iy * unitY);
+                        if (lastRow != imgOY)
                         {
-                            for (int ix = 0, oj = -1; ix < width; ix++)
+                            for (int ix = 0, lastColumn = -1; ix < width; ix++)
                             {
-                                var imgOX = (int)Math.Round((ix) * unitX);
+                                var imgOX = (int)Math.Round(ix * unitX);
                                 // Neighbouring pixels on the same source cell copy the previous
-                                // pixel's colour; ix is never 0 here because oj starts at -1.
-                                if (oj != imgOX)
+                                // pixel's colour; ix is never 0 here because lastColumn starts at -1.
+                                if (lastColumn != imgOX)
                                 {
                                     var tmpValue = values[imgOX, imgOY];
                                     if (tmpValue.HasValue)
@@ -103,7 +103,7 @@ namespace Chart2D
                                     colorTmp[ix] = colorTmp[ix - 1];
                                 }
                                 // 直近の値を保存
-                                oj = imgOX;
+                                lastColumn = imgOX;
                             }
                         }
 
@@ -118,7 +118,7 @@ namespace Chart2D
                             bytes[index + 3] = c.A;
                         }
                         // 直近の値を保存
-                        ol = imgOY;
+                        lastRow = imgOY;
                     }
 
                     Marshal.Copy(bytes, 0, imgData.Scan0, bytes.Length);
@@ -171,7 +171,7 @@ namespace Chart2D
                 }
                 else if (d <= 2)
                 {
-                    return -1d / 2d * d * d * d - -5d / 2d * d * d + -4 * d - -2;
+                    return -1d / 2d * d * d * d + 5d / 2d * d * d - 4 * d + 2;
                 }
                 else
                 {
@@ -195,21 +195,19 @@ namespace Chart2D
                     var sx = (int)xx;
 
                     var param = new System.Collections.Generic.List<(double Weight, double? Value)>(4);
-                    double? tmp = null;
                     var denominator = 0d;
                     for (int x = sx - 1; x <= sx + 2; x++)
                     {
                         var weight = weightFunc(Math.Abs(xx - x));
                         // Taps outside the grid reuse column sx.
-                        var ddd = x < 0 || sw <= x ? sx : x; // 端の値を採用
+                        var column = x < 0 || sw <= x ? sx : x; // 端の値を採用
                         // Counts 255 times the weight of each present tap; all present gives 255,
                         // so the coverage ratio carries into the second pass.
-                        denominator += weight * (dblmap[ddd, iy].HasValue ? 255 : 0);
-                        param.Add((weight, dblmap[ddd, iy]));
+                        denominator += weight * (dblmap[column, iy].HasValue ? 255 : 0);
+                        param.Add((weight, dblmap[column, iy]));
                     }
-                    tmp = WeightedAverage<T>(param);
 
-                    xBufZ[iy * width + ix] = tmp;
+                    xBufZ[iy * width + ix] = WeightedAverage<T>(param);
                     xBufA[iy * width + ix] = denominator;
                 }
             };
@@ -219,8 +217,7 @@ namespace Chart2D
 
             var img = new Bitmap(width, height, PixelFormat.Format32bppArgb);
 
-            var dstImg = img;
-            var dstData = dstImg.LockBits(new Rectangle(Point.Empty, dstImg.Size), ImageLockMode.WriteOnly, PixelFormat.Format32bppArgb);
+            var dstData = img.LockBits(new Rectangle(Point.Empty, img.Size), ImageLockMode.WriteOnly, PixelFormat.Format32bppArgb);
             var dbuf = new byte[dstData.Stride * img.Height];
             Marshal.Copy(dstData.Scan0, dbuf, 0, dbuf.Length);
             for (int i = 0; i < dbuf.Length; i += 4)
@@ -242,18 +239,17 @@ namespace Chart2D
                         var sy = (int)yy;
 
                         var param = new System.Collections.Generic.List<(double Weight, double? Value)>(4);
-                        var value = 0d;
                         var denominator = 0d;
                         for (int y = sy - 1; y <= sy + 2; y++)
                         {
                             var weight = weightFunc(Math.Abs(yy - y));
-                            var ddd = y < 0 || sh <= y ? sy : y; // 端の値を採用
+                            var row = y < 0 || sh <= y ? sy : y; // 端の値を採用
 
-                            denominator += weight * xBufA[ddd * width + ix];
-                            param.Add((weight, xBufZ[ddd * width + ix]));
+                            denominator += weight * xBufA[row * width + ix];
+                            param.Add((weight, xBufZ[row * width + ix]));
                         }
                         // A position with no data in any tap falls back to the scale minimum.
-                        value = WeightedAverage<T>(param) ?? lowerLimit;
+                        var value = WeightedAverage<T>(param) ?? lowerLimit;
 
                         // Values below -98 are forced transparent through a zero denominator.
                         if (value < -98)
@@ -288,17 +284,14 @@ namespace Chart2D
             }
 
             Marshal.Copy(dbuf, 0, dstData.Scan0, dbuf.Length);
-            dstImg.UnlockBits(dstData);
+            img.UnlockBits(dstData);
             if (gline)
             {
-                DrawGrid(dstImg, Color.Gray, xline, yline);
+                DrawGrid(img, Color.Gray, xline, yline);
             }
 
-            {
-                var ts = watch.ElapsedMilliseconds;
-                System.Diagnostics.Debug.WriteLine($"{nameof(Chart2DCreator)}.{nameof(CreateContour)} {ts}ms");
-            }
-            return dstImg;
+            System.Diagnostics.Debug.WriteLine($"{nameof(Chart2DCreator)}.{nameof(CreateContour)} {watch.ElapsedMilliseconds}ms");
+            return img;
         }
 
         /// <summary>
