@@ -116,13 +116,13 @@ Public Class ClassDrawNoise
                                 value = ERROR_VALUE
 
                                 For index As Integer = 0 To dIndexCount - 1
-                                    Dim tmp As Double = mdat.MaxLevel(index, i, d)
-                                    If tmp = ERROR_VALUE OrElse tmp = BLANK_VALUE Then
+                                    Dim cellLevel As Double = mdat.MaxLevel(index, i, d)
+                                    If cellLevel = ERROR_VALUE OrElse cellLevel = BLANK_VALUE Then
                                         value = ERROR_VALUE
                                         Exit For
                                     End If
 
-                                    value = Math.Max(value, tmp)
+                                    value = Math.Max(value, cellLevel)
 
                                 Next
                                 If value = BLANK_VALUE OrElse value = ERROR_VALUE Then
@@ -143,15 +143,15 @@ Public Class ClassDrawNoise
                                 value = 0.0
 
                                 For index As Integer = 0 To dIndexCount - 1
-                                    Dim tmp As Double = mdat.MaxLevel(index, i, d)
+                                    Dim cellLevel As Double = mdat.MaxLevel(index, i, d)
 
-                                    Console.WriteLine("tp =" & tmp.ToString())
+                                    Console.WriteLine("tp =" & cellLevel.ToString())
 
-                                    If tmp = BLANK_VALUE OrElse tmp = ERROR_VALUE Then
+                                    If cellLevel = BLANK_VALUE OrElse cellLevel = ERROR_VALUE Then
                                         value = ERROR_VALUE
                                         Exit For
                                     End If
-                                    value += Math.Pow(10, tmp / 10)
+                                    value += Math.Pow(10, cellLevel / 10)
 
                                 Next
                                 If value = BLANK_VALUE OrElse value = ERROR_VALUE Then
@@ -180,27 +180,27 @@ Public Class ClassDrawNoise
             Dim w As Integer = dxCount * pi
             Dim h As Integer = dyCount * pi
 
-            Dim pentck As Pen = New Pen(Color.DarkGray, 2) With {
+            Dim gridPen As Pen = New Pen(Color.DarkGray, 2) With {
                 .DashStyle = System.Drawing.Drawing2D.DashStyle.Solid,
                 .Alignment = System.Drawing.Drawing2D.PenAlignment.Inset
             }
-            g.DrawRectangle(pentck, New Rectangle(0, 0, w, h))
+            g.DrawRectangle(gridPen, New Rectangle(0, 0, w, h))
 
-            pentck.Width = 1
-            pentck.DashStyle = System.Drawing.Drawing2D.DashStyle.Dash
-            pentck.Alignment = System.Drawing.Drawing2D.PenAlignment.Center
+            gridPen.Width = 1
+            gridPen.DashStyle = System.Drawing.Drawing2D.DashStyle.Dash
+            gridPen.Alignment = System.Drawing.Drawing2D.PenAlignment.Center
             Dim i2 As Integer
             For i As Double = pi To w - pi Step pi
                 i2 = CInt(i)
-                g.DrawLine(pentck, i2, 0, i2, h)
+                g.DrawLine(gridPen, i2, 0, i2, h)
             Next
             For i As Double = pi To h - pi Step pi
                 i2 = CInt(i)
-                g.DrawLine(pentck, 0, i2, w, i2)
+                g.DrawLine(gridPen, 0, i2, w, i2)
             Next
 
-            pentck.Dispose()
-            pentck = Nothing
+            gridPen.Dispose()
+            gridPen = Nothing
         End If
 
 
@@ -218,11 +218,11 @@ Public Class ClassDrawNoise
         Dim cgb As CtlGradientBar = ctrlGrdBar
         Dim dob1 As ClassData = datObject1
         Dim dob2 As ClassData = datObject2
-        Dim chekPeak As Boolean = dob1.Settings.Band.MeasMode = 0
+        Dim isPeakMode As Boolean = dob1.Settings.Band.MeasMode = 0
         ' The grid comes from the traces in peak mode and from the measurement data in hold mode.
-        Dim dIndexCount As Integer = If(chekPeak, dob1.TraceData.CountD, dob1.MeasData.CountD)
-        Dim dxCount As Integer = If(chekPeak, dob1.TraceData.CountX, dob1.MeasData.CountX)
-        Dim dyCount As Integer = If(chekPeak, dob1.TraceData.CountY, dob1.MeasData.CountY)
+        Dim dIndexCount As Integer = If(isPeakMode, dob1.TraceData.CountD, dob1.MeasData.CountD)
+        Dim dxCount As Integer = If(isPeakMode, dob1.TraceData.CountX, dob1.MeasData.CountX)
+        Dim dyCount As Integer = If(isPeakMode, dob1.TraceData.CountY, dob1.MeasData.CountY)
 
         ' 〜1点のピクセル数を得る。
         Dim pi As Integer = 1
@@ -234,7 +234,7 @@ Public Class ClassDrawNoise
 
         Dim tBrush As Brush
         ' 〜色設定
-        If chekPeak Then
+        If isPeakMode Then
             Dim tra1 As ClassTraceDataList = dob1.TraceData
             Dim tra2 As ClassTraceDataList = dob2.TraceData
             Dim val1, val2, val3 As Double
@@ -405,25 +405,25 @@ Public Class ClassDrawNoise
             Dim w As Integer = dxCount * pi
             Dim h As Integer = dyCount * pi
 
-            Dim pentck As Pen = New Pen(Color.DarkGray, 1) With {
+            Dim gridPen As Pen = New Pen(Color.DarkGray, 1) With {
                 .DashStyle = System.Drawing.Drawing2D.DashStyle.Solid,
                 .Alignment = System.Drawing.Drawing2D.PenAlignment.Inset
             }
-            g.DrawRectangle(pentck, New Rectangle(0, 0, w, h))
+            g.DrawRectangle(gridPen, New Rectangle(0, 0, w, h))
 
-            pentck.DashStyle = System.Drawing.Drawing2D.DashStyle.Dash
-            pentck.Alignment = System.Drawing.Drawing2D.PenAlignment.Center
+            gridPen.DashStyle = System.Drawing.Drawing2D.DashStyle.Dash
+            gridPen.Alignment = System.Drawing.Drawing2D.PenAlignment.Center
             Dim i2 As Integer
             For i As Double = pi To w - pi Step pi
                 i2 = CInt(i)
-                g.DrawLine(pentck, i2, 0, i2, h)
+                g.DrawLine(gridPen, i2, 0, i2, h)
             Next
             For i As Double = pi To h - pi Step pi
                 i2 = CInt(i)
-                g.DrawLine(pentck, 0, i2, w, i2)
+                g.DrawLine(gridPen, 0, i2, w, i2)
             Next
-            pentck.Dispose()
-            pentck = Nothing
+            gridPen.Dispose()
+            gridPen = Nothing
         End If
 
         ' 〜イメージを返す。

@@ -13,10 +13,10 @@ Public Class ClassDrawNoiseContur
     Private Const BlankValue As Double = -998
     Private Const ErrorValue As Double = -999
 
-    Private ColorScaleTest As Chart.IChartScale = New Chart.ColorBar
+    Private ColorScale As Chart.IChartScale = New Chart.ColorBar
     Public ReadOnly Property ChartScale() As Chart.IChartScale
         Get
-            Return ColorScaleTest
+            Return ColorScale
         End Get
     End Property
 
@@ -228,25 +228,25 @@ Public Class ClassDrawNoiseContur
 
         ' This local scale shadows the field, so the ChartScale property never sees the limits or
         ' colours set here.
-        Dim ColorScaleTest As Chart.IChartScale = New Chart.ColorBar()
-        ColorScaleTest.Maximum = upperLimit
-        ColorScaleTest.Minimum = lowerLimit
+        Dim ColorScale As Chart.IChartScale = New Chart.ColorBar()
+        ColorScale.Maximum = upperLimit
+        ColorScale.Minimum = lowerLimit
         ' Changes zD in place, so it has to run before CreateContour.
         ClassDrawNoiseContur.anaume(zD, nXCount - 1, lowerLimit)
         If Gradient = True Then
             ' 250 colour steps give a smooth gradient, while 20 give visible bands.
-            ColorScaleTest.ColorCount = 250
-        Else : ColorScaleTest.ColorCount = 20
+            ColorScale.ColorCount = 250
+        Else : ColorScale.ColorCount = 20
         End If
         ' GrdBar is Shared, so assigning it changes the colours of every chart drawn afterwards.
-        ' When it is Nothing, the scale keeps the colours ColorScale sets.
+        ' When it is Nothing, the scale keeps the colours ColorBar sets.
         If GrdBar IsNot Nothing Then
-            ColorScaleTest.ColorArray = {GrdBar.StopColor, GrdBar.MidColor3, GrdBar.MidColor2, GrdBar.MidColor1, GrdBar.StartColor}
+            ColorScale.ColorArray = {GrdBar.StopColor, GrdBar.MidColor3, GrdBar.MidColor2, GrdBar.MidColor1, GrdBar.StartColor}
         End If
 
-        ImgChart = Chart2D.Chart2DCreator.CreateContour(Of Double)(ColorScaleTest, nXHigh, nYHigh, zD, isDrawGRID, nXCount, nYCount)
+        ImgChart = Chart2D.Chart2DCreator.CreateContour(Of Double)(ColorScale, nXHigh, nYHigh, zD, isDrawGRID, nXCount, nYCount)
 
-        ColorScaleTest = Nothing
+        ColorScale = Nothing
 
         ' Only when some cell was blank are white pixels made transparent. The cast requires
         ' CreateContour to return a Bitmap; otherwise it throws InvalidCastException.
@@ -497,18 +497,18 @@ Public Class ClassDrawNoiseContur
         Dim nYHigh As Integer = (nYCount - 1) * pointPixel
 
 
-        Dim ColorScaleTest As Chart.IChartScale = New Chart.ColorBar()
-        ColorScaleTest.Maximum = upperLimit
-        ColorScaleTest.Minimum = lowerLimit
+        Dim ColorScale As Chart.IChartScale = New Chart.ColorBar()
+        ColorScale.Maximum = upperLimit
+        ColorScale.Minimum = lowerLimit
         If Gradient = True Then
-            ColorScaleTest.ColorCount = 250
-        Else : ColorScaleTest.ColorCount = 20
+            ColorScale.ColorCount = 250
+        Else : ColorScale.ColorCount = 20
         End If
         If GrdBar IsNot Nothing Then
-            ColorScaleTest.ColorArray = {GrdBar.StopColor, GrdBar.MidColor3, GrdBar.MidColor2, GrdBar.MidColor1, GrdBar.StartColor}
+            ColorScale.ColorArray = {GrdBar.StopColor, GrdBar.MidColor3, GrdBar.MidColor2, GrdBar.MidColor1, GrdBar.StartColor}
         End If
-        ImgChart = Chart2D.Chart2DCreator.CreateContour(Of Double)(ColorScaleTest, nXHigh, nYHigh, zD, isDrawGRID, nXCount, nYCount)
-        ColorScaleTest = Nothing
+        ImgChart = Chart2D.Chart2DCreator.CreateContour(Of Double)(ColorScale, nXHigh, nYHigh, zD, isDrawGRID, nXCount, nYCount)
+        ColorScale = Nothing
 
         If isDrawGRID = True Then
             Chart2D.Chart2DCreator.DrawGrid(ImgChart, Color.Gray, nXCount, nYCount)

@@ -735,15 +735,15 @@ Public Class ClassPrintReport
         Dim refLv = CDbl(data(IdxD).Settings.Band.ReferenceLevelDbm)
         ' The labels match the plot span: the top is refLv and the bottom is refLv-100, both
         ' shifted by UnitOfNois. With refLv -20 and a shift of 0, they read -20.0 and -120.0.
-        Dim sUppe = (refLv + CInt(ClassAppData.UnitOfNois)).ToString("##0.0") & ClassAppData.NoisString
-        Dim sLowr = (refLv - 100 + CInt(ClassAppData.UnitOfNois)).ToString("##0.0") & ClassAppData.NoisString
+        Dim sUpper = (refLv + CInt(ClassAppData.UnitOfNois)).ToString("##0.0") & ClassAppData.NoisString
+        Dim sLower = (refLv - 100 + CInt(ClassAppData.UnitOfNois)).ToString("##0.0") & ClassAppData.NoisString
 
-        args.Graphics.DrawString(sUppe, csFont, Brushes.Black, X, Y)
-        args.Graphics.DrawString(sLowr, csFont, Brushes.Black, X, Y + H - YBorder)
+        args.Graphics.DrawString(sUpper, csFont, Brushes.Black, X, Y)
+        args.Graphics.DrawString(sLower, csFont, Brushes.Black, X, Y + H - YBorder)
 
 
         '横軸
-        Dim lenStr = Math.Max(sUppe.Length, sLowr.Length)
+        Dim lenStr = Math.Max(sUpper.Length, sLower.Length)
         ' Estimated label width used to inset the plot on both sides. A 9-character label gives
         ' 10.5*10*0.7 = 73.5, rounded up to 74.
         Dim aw = CInt(Math.Ceiling(csFont.Size * (lenStr + 1) * 0.7))
@@ -765,13 +765,13 @@ Public Class ClassPrintReport
         Dim xMax = area.X
 
         ' Double steps of 0.1 land at 0.1 to 0.9, so nine dotted lines are drawn each way.
-        For ifsli As Double = 0.1 To 0.9 Step 0.1
-            Dim px = CInt(W * ifsli)
+        For fraction As Double = 0.1 To 0.9 Step 0.1
+            Dim px = CInt(W * fraction)
             args.Graphics.DrawLine(pn, X + px, Y, X + px, Y + H)
             xMax = X + px
         Next
-        For ifsli As Double = 0.1 To 0.9 Step 0.1
-            Dim py = CInt(H * ifsli)
+        For fraction As Double = 0.1 To 0.9 Step 0.1
+            Dim py = CInt(H * fraction)
             args.Graphics.DrawLine(pn, X, Y + py, X + W, Y + py)
         Next
 
@@ -882,13 +882,13 @@ Public Class ClassPrintReport
             '行に改行コードが存在する場合は分割し、行数をカウントアップする
             Dim sData() = Split(data.Comment, vbNewLine)
             ' Lines are split only on the CR LF pair.
-            Dim conut = sData.Length
+            Dim rowCount = sData.Length
             Dim sValue As String = ""
             Dim MaxRow As Integer = 12
-            If conut > MaxRow Then
-                conut = MaxRow
+            If rowCount > MaxRow Then
+                rowCount = MaxRow
             End If
-            For i = 0 To conut - 1
+            For i = 0 To rowCount - 1
                 ' Empty lines are dropped after the 12-line cut, so fewer than 12 may be drawn.
                 If Not sData(i) = "" Then
                     sValue = sValue & sData(i) & vbNewLine

@@ -11,7 +11,7 @@ Public Class ControlCapture
     ''' Each method returns a new bitmap that the caller owns and must dispose. A zero width or
     ''' height makes the Bitmap constructor throw.
     ''' </summary>
-    Public Shared Function Capture0(ByVal ctrl As Control) As Bitmap
+    Public Shared Function CaptureByDrawToBitmap(ByVal ctrl As Control) As Bitmap
         Dim width As Integer = ctrl.Width
         Dim height As Integer = ctrl.Height
 
@@ -21,7 +21,7 @@ Public Class ControlCapture
         Return bmp
     End Function
 
-    Public Shared Function Capture1(ByVal ctrl As Control) As Bitmap
+    Public Shared Function CaptureByPrintWindow(ByVal ctrl As Control) As Bitmap
         Dim width As Integer = ctrl.Width
         Dim height As Integer = ctrl.Height
 
@@ -38,7 +38,7 @@ Public Class ControlCapture
         Return bmp
     End Function
 
-    Public Shared Function Capture2(ByVal ctrl As Control) As Bitmap
+    Public Shared Function CaptureFromScreen(ByVal ctrl As Control) As Bitmap
         Dim g1 As Graphics = ctrl.CreateGraphics()
 
         Dim bmp As Bitmap = New Bitmap(ctrl.Width, ctrl.Height, g1)

@@ -87,14 +87,14 @@ Public Class Form3D
 
         ' The chart is rendered at the picture box's current client size, so every resize produces
         ' a new bitmap.
-        Dim D3MS As Image = cls.createChart(LimL, LimU, Data, Drct, AngX, AngY, Pb.ClientSize, True)
+        Dim chartImage As Image = cls.createChart(LimL, LimU, Data, Drct, AngX, AngY, Pb.ClientSize, True)
 
         Call Pb.Clear()
 
         Dim s1 As New PictureBoxEx.PictureInfo
         s1.Path = ""
         s1.Enabled = True
-        s1.Image = D3MS
+        s1.Image = chartImage
         s1.Mode = PictureBoxEx.PictMode.Aspect
         s1.TranspRatio = 1 '透明度(不透明)
         Pb.BaiRitu = 1      '一応初期化

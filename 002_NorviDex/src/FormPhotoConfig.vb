@@ -721,7 +721,7 @@ Public Class FormPhotoConfig
 
     Private Sub cCancel_Click(sender As Object, e As EventArgs) Handles cCancel.Click
         If Not CopImg.ExistsImagePath Then
-            CopImg.DeletImagePath()
+            CopImg.DeleteImagePath()
         End If
         CopImg = Nothing
     End Sub
@@ -734,11 +734,11 @@ Public Class FormPhotoConfig
         If (SelectIdx > 0) AndAlso (SelectIdx <= Imagedata.Count - 1) Then
             ' This inserts a copy above, then removes the original, which the insert pushed to
             ' SelectIdx + 1, so the layer swaps with the one above. Moving into slot 0 changes the
-            ' base, so ChangImag1 runs.
+            ' base, so ChangeBaseImage runs.
             Imagedata.Insert(SelectIdx - 1, Imagedata(SelectIdx))
             Imagedata.RemoveAt(SelectIdx + 1)
             If SelectIdx = 1 Then
-                ChangImag1()
+                ChangeBaseImage()
             End If
             DispData()
             ' The selection follows the moved layer.
@@ -754,7 +754,7 @@ Public Class FormPhotoConfig
             Imagedata.Insert(SelectIdx + 2, Imagedata(SelectIdx))
             Imagedata.RemoveAt(SelectIdx)
             If SelectIdx = 0 Then
-                ChangImag1()
+                ChangeBaseImage()
             End If
             DispData()
             ChangeIdx(lImegeFile(SelectIdx + 1))
@@ -779,7 +779,7 @@ Public Class FormPhotoConfig
                 Try
                     If System.IO.File.Exists(ofd.FileName) Then
                         ' The layer keeps the name CopyFile returns. Replacing layer 0 goes
-                        ' through ChangImag1, so the base placement is recomputed.
+                        ' through ChangeBaseImage, so the base placement is recomputed.
                         Dim fnm = CopImg.CopyFile(ofd.FileName)
                         If SelectIdx <= Imagedata.Count - 1 Then
                             Imagedata(SelectIdx).Clear()
@@ -791,7 +791,7 @@ Public Class FormPhotoConfig
                             Imagedata.Add(tmp1)
                         End If
                         If SelectIdx = 0 Then
-                            ChangImag1()
+                            ChangeBaseImage()
                         Else
                             DispData()
                         End If
@@ -881,7 +881,7 @@ Public Class FormPhotoConfig
         '指定色取得
         If SelectIdx >= 0 AndAlso SelectIdx <= Imagedata.Count - 1 Then
             If ModeGetTpColor Then
-                Dim tmp = Imagedata(SelectIdx)
+                Dim selectedImage = Imagedata(SelectIdx)
                 Try
                     ' This maps the click to a source pixel of the layer. It subtracts the layer's
                     ' screen origin, divides by DispRatio to get base-image pixels, then divides
@@ -890,17 +890,17 @@ Public Class FormPhotoConfig
                     ' lookup and is ignored.
                     Dim iX = CInt((e.Location.X - cPictBox.UserXtoPbX(cPictBox.GetPictInfo(SelectIdx).Pos.X)) / DispRatio)
                     Dim iY = CInt((e.Location.Y - cPictBox.UserYtoPbY(cPictBox.GetPictInfo(SelectIdx).Pos.Y)) / DispRatio)
-                    iX = CInt(iX / tmp.SizeW)
-                    iY = CInt(iY / tmp.SizeH)
-                    Dim Clr = tmp.ImageData.GetPixelValue(iX, iY)
-                    tmp.TransparentColor = Color.FromArgb(Clr.A, Clr.R, Clr.G, Clr.B)
-                    tmp.Calc()
-                    lTpColor.BackColor = tmp.TransparentColor
+                    iX = CInt(iX / selectedImage.SizeW)
+                    iY = CInt(iY / selectedImage.SizeH)
+                    Dim Clr = selectedImage.ImageData.GetPixelValue(iX, iY)
+                    selectedImage.TransparentColor = Color.FromArgb(Clr.A, Clr.R, Clr.G, Clr.B)
+                    selectedImage.Calc()
+                    lTpColor.BackColor = selectedImage.TransparentColor
                     cPictBox.SetPictImage(SelectIdx, Imagedata(SelectIdx).ImageBitmap1)
                 Catch ex As Exception
 
                 End Try
-                tmp = Nothing
+                selectedImage = Nothing
             End If
             ' Pick mode ends after one click, whether or not a colour was read.
             cPictBox.Cursor = Cursors.Default
@@ -1181,7 +1181,7 @@ Public Class FormPhotoConfig
     End Function
 
     ' 基底画像の変更
-    Private Sub ChangImag1()
+    Private Sub ChangeBaseImage()
         ChangeIdxFlg = True
 
         Imagedata(0).Enable = True

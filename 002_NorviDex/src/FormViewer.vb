@@ -72,7 +72,7 @@ Public Class FormViewer
 
     ''' <summary>A control's picture, for the report.</summary>
     Public Function GetPbImage(ctrl As Control) As Image
-        Return ControlCapture.Capture0(ctrl)
+        Return ControlCapture.CaptureByDrawToBitmap(ctrl)
     End Function
 
 #Region "Data files"

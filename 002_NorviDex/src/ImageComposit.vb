@@ -255,7 +255,7 @@ Public Class ImageComposit
 	''' <summary>
 	''' イメージデータフォルダ,ファイルの削除
 	''' </summary>
-	Public Sub DeletImagePath()
+	Public Sub DeleteImagePath()
 		If System.IO.Directory.Exists(ImagePath) Then
 			Dim flst = System.IO.Directory.GetFiles(ImagePath)
 			For Each f As String In flst
@@ -268,9 +268,5 @@ Public Class ImageComposit
 			' file or subfolder remains.
 			System.IO.Directory.Delete(ImagePath)
 		End If
-	End Sub
-
-	Public Sub a()
-
 	End Sub
 End Class

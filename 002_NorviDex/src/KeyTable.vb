@@ -41,19 +41,19 @@ Public Class KeyTable
         End Get
 
         Set(ByVal mValue As String)
-            Dim nwVal As String = ""
+            Dim currentValue As String = ""
             Try
-                nwVal = CType(hashFD(Name), String)
+                currentValue = CType(hashFD(Name), String)
             Catch ex As Exception
             End Try
             ' Only a differing value marks the table changed. An empty or missing current value is
             ' treated as a new key, and a line is appended.
-            If mValue <> nwVal Then
-                If nwVal = "" Then
+            If mValue <> currentValue Then
+                If currentValue = "" Then
                     '新規キーなので追加
                     AddVal(Name, mValue)
                 Else
-                    CangeVal(Name, nwVal, mValue)
+                    ChangeVal(Name, currentValue, mValue)
                 End If
             End If
         End Set
@@ -119,10 +119,10 @@ Public Class KeyTable
     ''' 値の書き換え
     ''' </summary>
     ''' <param name="Name">変更するキーの名前</param>
-    ''' <param name="Nowvla">現在値（ファイル登載の生文字列）</param>
+    ''' <param name="nowValue">現在値（ファイル登載の生文字列）</param>
     ''' <param name="value">設定値</param>
     ''' <remarks></remarks>
-    Private Sub CangeVal(ByVal Name As String, ByVal Nowvla As String, ByVal value As String)
+    Private Sub ChangeVal(ByVal Name As String, ByVal nowValue As String, ByVal value As String)
 
         Changed = True
         hashFD(Name) = value
@@ -136,7 +136,7 @@ Public Class KeyTable
                 Dim com As String() = dat(1).Split(New String() {cmt1, cmt2}, StringSplitOptions.None)
                 ' Replacing inside the raw text keeps the spacing, so " 10" with 10 changed to 20
                 ' becomes " 20".
-                com(0) = com(0).Replace(Nowvla, value)
+                com(0) = com(0).Replace(nowValue, value)
                 If com.Length = 2 Then
                     ' The comment survives only when exactly one marker is present, and it is
                     ' always written back after a tab and ";".

@@ -10,7 +10,7 @@ Public Class Systemini
     Public PixelCorrectH As Integer = -3
     Public AuxInputLogic As String = "ON"
     Public StatusOutDev As String = ""
-    Public StausOutON As Integer = 1
+    Public StatusOutON As Integer = 1
     'StatusOutDevON=0 Reverse
 
     Sub New()
@@ -20,7 +20,7 @@ Public Class Systemini
         Dim FILE_NAME = Application.StartupPath + "\Systemini.ini"
 
         StatusOutDev = ""
-        StausOutON = 1
+        StatusOutON = 1
 
         Try
             Dim ParaLine = System.IO.File.ReadAllLines(FILE_NAME, System.Text.Encoding.Default)
@@ -47,15 +47,15 @@ Public Class Systemini
                         AuxInputLogic = sBuff(1).Trim
                     Case "StatusOutDev"
                         ' The defaults are reset on each StatusOutDev line, so the last such line
-                        ' wins. "Dev1,0" gives device "Dev1" and StausOutON 0. "Dev1" alone keeps
+                        ' wins. "Dev1,0" gives device "Dev1" and StatusOutON 0. "Dev1" alone keeps
                         ' 1.
                         StatusOutDev = ""
-                        StausOutON = 1
+                        StatusOutON = 1
                         If sBuff(1).Trim <> "" Then
                             Dim vv = sBuff(1).Trim.Split(",")
                             StatusOutDev = vv(0).Trim
                             If vv.Count = 2 Then
-                                StausOutON = vv(1).Trim
+                                StatusOutON = vv(1).Trim
                             End If
                         End If
 

@@ -280,7 +280,7 @@ Namespace Common
 		''' <param name="keta">出力の有効桁数</param>
 		''' <param name="SubStr">単位</param>
 		''' <returns>数値+単位文字列</returns>
-		Public Shared Function RoundValuehSubStr(ByVal Value As Double, ByVal keta As Integer, ByVal SubStr As String) As String
+		Public Shared Function RoundValueWithSubStr(ByVal Value As Double, ByVal keta As Integer, ByVal SubStr As String) As String
 			Dim expo As Integer
 			' Uses the caller's prefix instead of choosing one. An unknown prefix scales by 10^0
 			' but is still appended.
