@@ -445,12 +445,12 @@ Public Class ClassControlSA
 #End Region
 
 #Region "Method - GotoLocal"
-    Public Sub GotoLOcal()
+    Public Sub GotoLocal()
         Try
             ExecCommand(SaDef.GOTOLOCAL)
         Catch ex As Exception
-            Me.log.LogError("ClassControlSa.GotoLOcal", ex)
-            Me.LastErr = "GotoLOcal." + ex.Message
+            Me.log.LogError("ClassControlSa.GotoLocal", ex)
+            Me.LastErr = "GotoLocal." + ex.Message
             Throw
         End Try
     End Sub
@@ -839,7 +839,6 @@ Public Class ClassControlSA
                 Exit Do
             End If
         Loop
-        Dim timeout As Boolean = diffTm.TotalMilliseconds >= timeoutms
     End Sub
 
 #Region "Method - WaitQu2"

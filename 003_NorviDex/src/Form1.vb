@@ -7,8 +7,8 @@ Partial Friend Class Form1
         Application.Run(My.Forms.Form1)
     End Sub
 
-    Private Sub Button2_Click(sender As Object, e As EventArgs) Handles btn1.Click
-        ' An empty label means no analyzer has been chosen yet, so Form2 keeps its own selection.
+    Private Sub btn1_Click(sender As Object, e As EventArgs) Handles btn1.Click
+        ' An empty label means no analyzer has been chosen yet, so FormSaAddress keeps its own selection.
         If LabelSaName.Text <> String.Empty Then
             FormSaAddress.cbSelectSA.Text = LabelSaName.Text
         End If
@@ -22,7 +22,7 @@ Partial Friend Class Form1
         End If
     End Sub
 
-    Private Sub Button3_Click(sender As Object, e As EventArgs) Handles btn2.Click
+    Private Sub btn2_Click(sender As Object, e As EventArgs) Handles btn2.Click
         ' The dialog starts from the control's current conditions, and the control is refreshed
         ' from ContSA only on OK.
         ContSA.SaCond = ControlSaCondFreq1.SaCond
@@ -32,11 +32,11 @@ Partial Friend Class Form1
         End If
     End Sub
 
-    Private Sub Button5_Click(sender As Object, e As EventArgs) Handles btn3.Click
+    Private Sub btn3_Click(sender As Object, e As EventArgs) Handles btn3.Click
         Me.Close()
     End Sub
 
-    Private Sub Button4_Click(sender As Object, e As EventArgs) Handles btn4.Click
+    Private Sub btn4_Click(sender As Object, e As EventArgs) Handles btn4.Click
         Try
             ContSA.LogLevel = 3
             ContSA.LiveMode = True
@@ -187,7 +187,7 @@ Partial Friend Class Form1
         Next
     End Sub
 
-    Private Sub Button1_Click_1(sender As Object, e As EventArgs) Handles Button1.Click
+    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
         ' CInt rounds a decimal entry to the nearest integer, so 1500.6 becomes 1501, and it
         ' throws on text that is not a number.
         ContSA.TimeOut = CInt(tbTimeOut.Text)

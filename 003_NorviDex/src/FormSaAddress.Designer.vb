@@ -85,7 +85,7 @@ Partial Class FormSaAddress
         Me.ControlSaAddress1.Size = New System.Drawing.Size(178, 169)
         Me.ControlSaAddress1.TabIndex = 5
         '
-        'Form2
+        'FormSaAddress
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 12.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
@@ -96,7 +96,7 @@ Partial Class FormSaAddress
         Me.Controls.Add(Me.ControlSaAddress1)
         Me.Controls.Add(Me.Label1)
         Me.Controls.Add(Me.cbSelectSA)
-        Me.Name = "Form2"
+        Me.Name = "FormSaAddress"
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
         Me.Text = "Form2"
         Me.ResumeLayout(False)

@@ -188,7 +188,7 @@ Friend Class FormSaContLib
                "[SA選択]でSAを選択しなおす事で、定義ファイルが再読み込みされます")
     End Sub
 
-    Private Sub BtnSetTimeOut_Click_1(sender As Object, e As EventArgs) Handles BtnSetTimeOut.Click
+    Private Sub BtnSetTimeOut_Click(sender As Object, e As EventArgs) Handles BtnSetTimeOut.Click
         Dim str As String
         str = "TimeOut(ms) Setting ="
         Try

@@ -74,7 +74,7 @@ Partial Class FormSaParam
         Me.ControlSaCondition1.Size = New System.Drawing.Size(330, 592)
         Me.ControlSaCondition1.TabIndex = 92
         '
-        'Form3
+        'FormSaParam
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 12.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
@@ -84,7 +84,7 @@ Partial Class FormSaParam
         Me.Controls.Add(Me.ControlSaCondition1)
         Me.Controls.Add(Me.LabelSaName)
         Me.MinimumSize = New System.Drawing.Size(366, 39)
-        Me.Name = "Form3"
+        Me.Name = "FormSaParam"
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
         Me.Text = "Form3"
         Me.ResumeLayout(False)

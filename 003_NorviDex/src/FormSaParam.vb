@@ -1,5 +1,5 @@
 Partial Friend Class FormSaParam
-    Private Sub Form3_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub FormSaParam_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         LabelSaName.Text = FormSaContLib.ContSA.SaName
         ControlSaCondition1.SaDef = FormSaContLib.ContSA.SaDef
         ControlSaCondition1.SaCond = FormSaContLib.ContSA.SaCond
