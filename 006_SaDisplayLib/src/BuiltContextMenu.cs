@@ -14,14 +14,14 @@ namespace SaDisplayLib
         public static readonly ToolStripMenuItem Start = new ToolStripMenuItem("Start Frequency");
         public static readonly ToolStripMenuItem Stop = new ToolStripMenuItem("Stop Frequency");
         public static readonly ToolStripMenuItem Zone = new ToolStripMenuItem("Zone Mode");
-        internal static ToolStripItem l() => new ToolStripSeparator();
+        internal static ToolStripItem Separator() => new ToolStripSeparator();
         /// <summary>
         /// Items are fresh copies built from the static items' text; text is the only link between
         /// a shown item and its static counterpart, so two items must never share a caption.
         /// </summary>
         public BuiltContextMenu() => Items.AddRange(new ToolStripItem[] { new ToolStripMenuItem(Ref.Text) ,
-                                            new ToolStripMenuItem(Div.Text),l(),
-                                            new ToolStripMenuItem(Start.Text), new ToolStripMenuItem(Stop.Text),l(),
+                                            new ToolStripMenuItem(Div.Text),Separator(),
+                                            new ToolStripMenuItem(Start.Text), new ToolStripMenuItem(Stop.Text),Separator(),
                                             new ToolStripMenuItem(Zone.Text)
         });
         protected override void OnItemClicked(ToolStripItemClickedEventArgs e)

@@ -39,19 +39,19 @@ namespace SaDisplayLib
             }
             catch (Exception) { }
 
-            var existFile = false;
+            var found = false;
             for (var i = 0; i <= winpos.Length - 1; i++)
             {
                 // A line is the form's when its first field is the form's name.
                 if (winpos[i].StartsWith(form.Name + ","))
                 {
-                    existFile = true;
+                    found = true;
                     winpos[i] = str;
                     break;
                 }
             }
 
-            if (!existFile)
+            if (!found)
             {
                 var wp = winpos;
                 // Grows the array by one so the new entry goes last; e.g. 3 existing lines become

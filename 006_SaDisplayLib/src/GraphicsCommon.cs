@@ -1,9 +1,5 @@
-#define Check
 using System.Drawing;
 using System.Windows;
-using Pnt = System.Drawing.Point;
-using Siz = System.Drawing.Size;
-using Rct = System.Drawing.RectangleF;
 using System;
 using System.Drawing.Imaging;
 using System.Drawing.Drawing2D;
@@ -32,10 +28,10 @@ namespace SaDisplayLib
         /// the displayed value can differ from the param's.
         /// </summary>
         internal static float Draw(Graphics g, Font font, Brush brush, PointF point,
-           ICommonSaParam param, decimal refference, LevelUnitType unit)
+           ICommonSaParam param, decimal reference, LevelUnitType unit)
         {
             var attV = Util.Att.GetText(param == null ? 0 : param.Att);
-            var refV = Lvl.GetText(refference, unit);
+            var refV = Lvl.GetText(reference, unit);
             var swtV = Swt.GetText(param == null ? 0 : param.SWT);
             var rbwV = Frq.GetText(param == null ? 0 : param.RBW);
             var vbwV = Frq.GetText(param == null ? 0 : param.VBW);
@@ -50,7 +46,7 @@ namespace SaDisplayLib
             if (param != null && !param.AutoAtt)
                 g.DrawString(Ast, fontB, brush, x, y);
             // A star marks Ref when the displayed reference differs from the param's value.
-            if (param != null && (decimal)param.Ref != refference)
+            if (param != null && (decimal)param.Ref != reference)
                 g.DrawString(Ast, fontB, brush, x, y + height);
 
             x += width;

@@ -103,7 +103,7 @@ namespace SaDisplayLib
         }
 
         private long startHz0 = 0;
-        private long StopHz0 = 0;
+        private long stopHz0 = 0;
 
         /// <summary>
         /// Snaps a requested range inward to sweep points: the start index is rounded up and the
@@ -441,10 +441,10 @@ namespace SaDisplayLib
             var point = e.Location;
 
             // Level axis is always moved
-            int buf = GetLevel(point.Y) - GetLevel(startPoint.Y);
-            if (0 < Math.Abs(buf))
+            int levelDiff = GetLevel(point.Y) - GetLevel(startPoint.Y);
+            if (0 < Math.Abs(levelDiff))
             {
-                _Ref -= buf;
+                _Ref -= levelDiff;
                 dragStartPoint.Y = point.Y;
                 repaint = true;
             }
@@ -542,9 +542,7 @@ namespace SaDisplayLib
             {
                 var rect = GraphRectangle;
                 var place = (x - rect.X) / (rect.Width - 1);
-                long freq;
-                freq = (long)(startHz + (stopHz - startHz) * place);
-                return freq;
+                return (long)(startHz + (stopHz - startHz) * place);
             }
             else
                 return base.GetFreq(x);
@@ -552,11 +550,11 @@ namespace SaDisplayLib
 
         protected override void DrawTrace(Graphics g, Size s)
         {
-            if (IsFreqLog && startHz != startHz0 && stopHz != StopHz0)
+            if (IsFreqLog && startHz != startHz0 && stopHz != stopHz0)
             {
                 DrawAxisXLog(g, s, startHz, stopHz);
                 startHz0 = startHz;
-                StopHz0 = stopHz;
+                stopHz0 = stopHz;
             }
             if (BuiltContextMenu.Zone.Checked)
             {

@@ -13,7 +13,7 @@ namespace SaDisplayLib
             private const string FormatMHz = "{0} MHz";
             private const string FormatGHz = "{0} GHz";
 
-            private readonly static decimal Kiro = 1000M;
+            private readonly static decimal Kilo = 1000M;
             private readonly static decimal Mega = 1000M * 1000M;
             private readonly static decimal Giga = 1000M * 1000M * 1000M;
 
@@ -33,9 +33,9 @@ namespace SaDisplayLib
                 {
                     text = string.Format(FormatMHz, value / Mega);
                 }
-                else if (Kiro <= value)
+                else if (Kilo <= value)
                 {
-                    text = string.Format(FormatkHz, value / Kiro);
+                    text = string.Format(FormatkHz, value / Kilo);
                 }
                 else
                 {
@@ -74,8 +74,7 @@ namespace SaDisplayLib
             private const string FormatPts = "{0} pts";
             internal static string GetText(int value)
             {
-                string text = string.Format(FormatPts, value);
-                return text;
+                return string.Format(FormatPts, value);
             }
         }
         internal static class Att
@@ -83,8 +82,7 @@ namespace SaDisplayLib
             private const string FormatAtt = "{0} dB";
             internal static string GetText(int value)
             {
-                string text = string.Format(FormatAtt, value);
-                return text;
+                return string.Format(FormatAtt, value);
             }
         }
         internal static class Level
@@ -94,23 +92,20 @@ namespace SaDisplayLib
             /// The enum value is an offset added to a dBm figure before printing the unit name.
             /// With dBuV (107), -20 gives "87 dBuV".
             /// </summary>
-            internal static string GetText(int value1, LevelUnitType value2)
+            internal static string GetText(int value, LevelUnitType unit)
             {
-                string text = (value1 + (int)value2) + space + value2;
-                return text;
+                return (value + (int)unit) + space + unit;
             }
-            internal static string GetText(double value1, LevelUnitType value2)
+            internal static string GetText(double value, LevelUnitType unit)
             {
-                string text = (value1 + (int)value2).ToString("0.00") + space + value2;
-                return text;
+                return (value + (int)unit).ToString("0.00") + space + unit;
             }
             /// <summary>
             /// "0.#" prints at most one decimal and drops a trailing zero.
             /// </summary>
-            internal static string GetText(decimal value1, LevelUnitType value2)
+            internal static string GetText(decimal value, LevelUnitType unit)
             {
-                string text = (value1 + (int)value2).ToString("0.#") + space + value2;
-                return text;
+                return (value + (int)unit).ToString("0.#") + space + unit;
             }
         }
     }
