@@ -10,10 +10,8 @@ Public Class ClassDrawNoise
                                        ByVal ctrlGrdBar As CtlGradientBar, ByVal dataObject As ClassData, _
                                        ByVal isDrawGRID As Boolean, ByVal magneticFlux As Boolean) As Image
 
-        Dim aIndex As Integer = angleIndex
         Dim mdat = dataObject.MeasData
         Dim dat = dataObject.TraceData
-        Dim cgb As CtlGradientBar = ctrlGrdBar
         ' 〜ＧＲＩＤ分割数を得る。
         Dim dIndexCount As Integer
         Dim dxCount As Integer
@@ -41,12 +39,12 @@ Public Class ClassDrawNoise
         Dim tBrush As Brush
         Select Case dataObject.Settings.Band.MeasMode
             Case 0 ' ピークモード
-                Select Case aIndex
+                Select Case angleIndex
                     Case Is >= 0 ' レポートを選択している場合
                         For i As Integer = 0 To dxCount - 1
                             For d As Integer = 0 To dyCount - 1
-                                value = dat.PeakValue(aIndex, i, d)
-                                tBrush = New SolidBrush(cgb.GetColor(value))
+                                value = dat.PeakValue(angleIndex, i, d)
+                                tBrush = New SolidBrush(ctrlGrdBar.GetColor(value))
 
                                 If value = BLANK_VALUE OrElse value = ERROR_VALUE Then
                                     ' 何もしない
@@ -62,7 +60,7 @@ Public Class ClassDrawNoise
                         For i As Integer = 0 To dxCount - 1
                             For d As Integer = 0 To dyCount - 1
                                 value = dat.MaxPeak(i, d)
-                                tBrush = New SolidBrush(cgb.GetColor(value))
+                                tBrush = New SolidBrush(ctrlGrdBar.GetColor(value))
                                 If value = ERROR_VALUE Then
                                     ' 何もしない
                                 Else
@@ -81,7 +79,7 @@ Public Class ClassDrawNoise
                         For i As Integer = 0 To dxCount - 1
                             For d As Integer = 0 To dyCount - 1
                                 value = dat.TotalPeak(i, d)
-                                tBrush = New SolidBrush(cgb.GetColor(value))
+                                tBrush = New SolidBrush(ctrlGrdBar.GetColor(value))
                                 If value = ERROR_VALUE Then
                                     ' 何もしない
                                 Else
@@ -93,12 +91,12 @@ Public Class ClassDrawNoise
 
                 End Select
             Case Else ' ホールドモード
-                Select Case aIndex
+                Select Case angleIndex
                     Case Is >= 0 ' レポートを選択している場合
                         For i As Integer = 0 To dxCount - 1
                             For d As Integer = 0 To dyCount - 1
-                                value = mdat.MaxLevel(aIndex, i, d)
-                                tBrush = New SolidBrush(cgb.GetColor(value))
+                                value = mdat.MaxLevel(angleIndex, i, d)
+                                tBrush = New SolidBrush(ctrlGrdBar.GetColor(value))
 
                                 If value = BLANK_VALUE OrElse value = ERROR_VALUE Then
                                     ' 何もしない
@@ -129,7 +127,7 @@ Public Class ClassDrawNoise
                                     ' 何もしない
                                 Else
 
-                                    tBrush = New SolidBrush(cgb.GetColor(value))
+                                    tBrush = New SolidBrush(ctrlGrdBar.GetColor(value))
                                     g.FillRectangle(tBrush, i * pi, d * pi, pi, pi)
                                     tBrush.Dispose()
                                 End If
@@ -161,7 +159,7 @@ Public Class ClassDrawNoise
                                     value = 10 * Math.Log10(value)
                                     Console.WriteLine("vl =" & value.ToString())
 
-                                    tBrush = New SolidBrush(cgb.GetColor(value))
+                                    tBrush = New SolidBrush(ctrlGrdBar.GetColor(value))
 
                                     g.FillRectangle(tBrush, i * pi, d * pi, pi, pi)
                                     tBrush.Dispose()
@@ -211,18 +209,14 @@ Public Class ClassDrawNoise
 
     End Function
     Public Overloads Shared Function CreateChart(ByVal angleIndex As Integer, ByVal pointPixel As Integer, _
-                                    ByVal ctrlGrdBar As CtlGradientBar, ByVal datObject1 As ClassData, _
-                                     ByVal datObject2 As ClassData, ByVal isDrawGRID As Boolean) As Image
+                                    ByVal ctrlGrdBar As CtlGradientBar, ByVal dataObject1 As ClassData, _
+                                     ByVal dataObject2 As ClassData, ByVal isDrawGRID As Boolean) As Image
 
-        Dim aIndex As Integer = angleIndex
-        Dim cgb As CtlGradientBar = ctrlGrdBar
-        Dim dob1 As ClassData = datObject1
-        Dim dob2 As ClassData = datObject2
-        Dim isPeakMode As Boolean = dob1.Settings.Band.MeasMode = 0
+        Dim isPeakMode As Boolean = dataObject1.Settings.Band.MeasMode = 0
         ' The grid comes from the traces in peak mode and from the measurement data in hold mode.
-        Dim dIndexCount As Integer = If(isPeakMode, dob1.TraceData.CountD, dob1.MeasData.CountD)
-        Dim dxCount As Integer = If(isPeakMode, dob1.TraceData.CountX, dob1.MeasData.CountX)
-        Dim dyCount As Integer = If(isPeakMode, dob1.TraceData.CountY, dob1.MeasData.CountY)
+        Dim dIndexCount As Integer = If(isPeakMode, dataObject1.TraceData.CountD, dataObject1.MeasData.CountD)
+        Dim dxCount As Integer = If(isPeakMode, dataObject1.TraceData.CountX, dataObject1.MeasData.CountX)
+        Dim dyCount As Integer = If(isPeakMode, dataObject1.TraceData.CountY, dataObject1.MeasData.CountY)
 
         ' 〜1点のピクセル数を得る。
         Dim pi As Integer = 1
@@ -235,11 +229,11 @@ Public Class ClassDrawNoise
         Dim tBrush As Brush
         ' 〜色設定
         If isPeakMode Then
-            Dim tra1 As ClassTraceDataList = dob1.TraceData
-            Dim tra2 As ClassTraceDataList = dob2.TraceData
+            Dim tra1 As ClassTraceDataList = dataObject1.TraceData
+            Dim tra2 As ClassTraceDataList = dataObject2.TraceData
             Dim val1, val2, val3 As Double
 
-            Select Case aIndex
+            Select Case angleIndex
                 Case Is >= 0 ' レポートを選択している場合
 
                     Dim max As Double = 0.0
@@ -247,8 +241,8 @@ Public Class ClassDrawNoise
 
                     For i As Integer = 0 To dxCount - 1
                         For d As Integer = 0 To dyCount - 1
-                            val1 = tra1.PeakValue(aIndex, i, d)
-                            val2 = tra2.PeakValue(aIndex, i, d)
+                            val1 = tra1.PeakValue(angleIndex, i, d)
+                            val2 = tra2.PeakValue(angleIndex, i, d)
 
                             If CheckBlank(val1, val2) Then
                                 val3 = val2 - val1
@@ -261,16 +255,16 @@ Public Class ClassDrawNoise
                             End If
                         Next
                     Next
-                    cgb.StartValue = min
-                    cgb.StopValue = max
+                    ctrlGrdBar.StartValue = min
+                    ctrlGrdBar.StopValue = max
                     For i As Integer = 0 To dxCount - 1
                         For d As Integer = 0 To dyCount - 1
-                            val1 = tra1.PeakValue(aIndex, i, d)
-                            val2 = tra2.PeakValue(aIndex, i, d)
+                            val1 = tra1.PeakValue(angleIndex, i, d)
+                            val2 = tra2.PeakValue(angleIndex, i, d)
 
                             If CheckBlank(val1, val2) Then
                                 val3 = val2 - val1
-                                tBrush = New SolidBrush(cgb.GetColor(val3))
+                                tBrush = New SolidBrush(ctrlGrdBar.GetColor(val3))
                                 g.FillRectangle(tBrush, i * pi, d * pi, pi, pi)
                                 tBrush.Dispose()
                             End If
@@ -285,7 +279,7 @@ Public Class ClassDrawNoise
 
                             If CheckBlank(val1, val2) Then
                                 val3 = val2 - val1
-                                tBrush = New SolidBrush(cgb.GetColor(val3))
+                                tBrush = New SolidBrush(ctrlGrdBar.GetColor(val3))
                                 g.FillRectangle(tBrush, i * pi, d * pi, pi, pi)
                                 tBrush.Dispose()
                             End If
@@ -301,7 +295,7 @@ Public Class ClassDrawNoise
 
                             If CheckBlank(val1, val2) Then
                                 val3 = val2 - val1
-                                tBrush = New SolidBrush(cgb.GetColor(val3))
+                                tBrush = New SolidBrush(ctrlGrdBar.GetColor(val3))
                                 g.FillRectangle(tBrush, i * pi, d * pi, pi, pi)
                                 tBrush.Dispose()
                             End If
@@ -311,20 +305,20 @@ Public Class ClassDrawNoise
 
             End Select
         Else
-            Dim mra As ClassMeasDataList = dob1.MeasData
-            Dim mrb As ClassMeasDataList = dob2.MeasData
+            Dim mra As ClassMeasDataList = dataObject1.MeasData
+            Dim mrb As ClassMeasDataList = dataObject2.MeasData
             Dim val1, val2, val3 As Double
 
-            Select Case aIndex
+            Select Case angleIndex
                 Case Is >= 0 ' レポートを選択している場合
                     For i As Integer = 0 To dxCount - 1
                         For d As Integer = 0 To dyCount - 1
-                            val1 = mra.MaxLevel(aIndex, i, d)
-                            val2 = mrb.MaxLevel(aIndex, i, d)
+                            val1 = mra.MaxLevel(angleIndex, i, d)
+                            val2 = mrb.MaxLevel(angleIndex, i, d)
 
                             If CheckBlank(val1, val2) Then
                                 val3 = val2 - val1
-                                tBrush = New SolidBrush(cgb.GetColor(val3))
+                                tBrush = New SolidBrush(ctrlGrdBar.GetColor(val3))
                                 g.FillRectangle(tBrush, i * pi, d * pi, pi, pi)
                                 tBrush.Dispose()
 
@@ -354,7 +348,7 @@ Public Class ClassDrawNoise
                             Next
                             If CheckBlank(val1, val2) Then
                                 val3 = val2 - val1
-                                tBrush = New SolidBrush(cgb.GetColor(val3))
+                                tBrush = New SolidBrush(ctrlGrdBar.GetColor(val3))
                                 g.FillRectangle(tBrush, i * pi, d * pi, pi, pi)
                                 tBrush.Dispose()
                             End If
@@ -388,7 +382,7 @@ Public Class ClassDrawNoise
                                 val1 = 10 * Math.Log10(val1)
                                 val2 = 10 * Math.Log10(val2)
                                 val3 = val2 - val1
-                                tBrush = New SolidBrush(cgb.GetColor(val3))
+                                tBrush = New SolidBrush(ctrlGrdBar.GetColor(val3))
                                 g.FillRectangle(tBrush, i * pi, d * pi, pi, pi)
                                 tBrush.Dispose()
                             End If

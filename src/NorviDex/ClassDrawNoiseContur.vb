@@ -271,11 +271,9 @@ Public Class ClassDrawNoiseContur
     ''' </summary>
     Public Shared Function CreateChart(ByVal lowerLimit As Double, ByVal upperLimit As Double,
                                        ByVal angleIndex As Integer, ByVal pointPixel As Integer,
-                                      ByVal datObject1 As ClassData, ByVal datObject2 As ClassData, ByRef isDrawGRID As Boolean, Gradient As Boolean) As Image
+                                      ByVal dataObject1 As ClassData, ByVal dataObject2 As ClassData, ByRef isDrawGRID As Boolean, Gradient As Boolean) As Image
         Dim ImgChart As Image
 
-        Dim dataObject1 As ClassData = datObject1
-        Dim dataObject2 As ClassData = datObject2
         Dim newtDatObject() As ClassData = {dataObject1, dataObject2}
 
         For Each dat As ClassData In newtDatObject
