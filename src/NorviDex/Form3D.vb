@@ -16,7 +16,6 @@ Public Class Form3D
     Private Data As ClassData
     Private AngX As Integer     'X軸の視点角度
     Private AngY As Integer     'Y軸の視点角度
-    Private ReadOnly BtnN As Button
 
     ''' <summary>
     ''' 測定面の方向を設定

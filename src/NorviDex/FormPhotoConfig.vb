@@ -17,10 +17,10 @@ Public Class FormPhotoConfig
 
     Private CopImg As ImageComposit
 
-    Private ReadOnly lImegeFile() As System.Windows.Forms.Label
+    Private ReadOnly lImageFiles() As System.Windows.Forms.Label
     Private ReadOnly Imagedata As List(Of ImageInfo)
     ''' <summary>
-    ''' This indexes both Imagedata and lImegeFile, and 0 is the base layer.
+    ''' This indexes both Imagedata and lImageFiles, and 0 is the base layer.
     ''' </summary>
     Private SelectIdx As Integer = -1
     ''' <summary>
@@ -114,7 +114,7 @@ Public Class FormPhotoConfig
         End If
         Imagedata = CopImg.Imagedata
 
-        lImegeFile = AddLabel(lImageFile0, 10)
+        lImageFiles = AddLabel(lImageFile0, 10)
         ' This holds off the change handlers while the labels and controls are first filled.
         ' SetCond clears it again.
         ChangeIdxFlg = True
@@ -122,7 +122,7 @@ Public Class FormPhotoConfig
         ' SelectIdx is set directly instead of through ChangeIdx, so the highlight and the
         ' disabled group are set by hand.
         SelectIdx = 0
-        lImegeFile(SelectIdx).BackColor = Color.FromArgb(&HFFD0FEFF)
+        lImageFiles(SelectIdx).BackColor = Color.FromArgb(&HFFD0FEFF)
         GroupBox1.Enabled = False
         SetCond()
 
@@ -644,7 +644,7 @@ Public Class FormPhotoConfig
 
     Private Sub cPictBox_MouseUp(sender As Object, e As MouseEventArgs) Handles cPictBox.MouseUp
         mEdit = DragMode.None
-        ' MouseClick is raised before MouseUp, so pb1_Click still sees ModeGetTpColor set before
+        ' MouseClick is raised before MouseUp, so cPictBox_MouseClick still sees ModeGetTpColor set before
         ' it is cleared here.
         ModeGetTpColor = False
         ModeChangeOffs = False
@@ -742,7 +742,7 @@ Public Class FormPhotoConfig
             End If
             DispData()
             ' The selection follows the moved layer.
-            ChangeIdx(lImegeFile(SelectIdx - 1))
+            ChangeIdx(lImageFiles(SelectIdx - 1))
         End If
     End Sub
 
@@ -757,7 +757,7 @@ Public Class FormPhotoConfig
                 ChangeBaseImage()
             End If
             DispData()
-            ChangeIdx(lImegeFile(SelectIdx + 1))
+            ChangeIdx(lImageFiles(SelectIdx + 1))
         End If
     End Sub
 
@@ -785,10 +785,9 @@ Public Class FormPhotoConfig
                             Imagedata(SelectIdx).Clear()
                             Imagedata(SelectIdx).ImageFile = fnm
                         Else
-                            Dim tmp1 = New ImageInfo With {
+                            Imagedata.Add(New ImageInfo With {
                                 .ImageFile = fnm
-                                }
-                            Imagedata.Add(tmp1)
+                                })
                         End If
                         If SelectIdx = 0 Then
                             ChangeBaseImage()
@@ -877,7 +876,7 @@ Public Class FormPhotoConfig
         End If
     End Sub
 
-    Private Sub pb1_Click(sender As Object, e As MouseEventArgs) Handles cPictBox.MouseClick
+    Private Sub cPictBox_MouseClick(sender As Object, e As MouseEventArgs) Handles cPictBox.MouseClick
         '指定色取得
         If SelectIdx >= 0 AndAlso SelectIdx <= Imagedata.Count - 1 Then
             If ModeGetTpColor Then
@@ -908,7 +907,7 @@ Public Class FormPhotoConfig
         End If
     End Sub
 
-    Private Sub pb1_MouseLeave(sender As Object, e As EventArgs) Handles cPictBox.MouseLeave
+    Private Sub cPictBox_MouseLeave(sender As Object, e As EventArgs) Handles cPictBox.MouseLeave
         cPictBox.Cursor = Cursors.Default
         ModeGetTpColor = False
     End Sub
@@ -1083,10 +1082,10 @@ Public Class FormPhotoConfig
         Dim n As Integer = CType(sender, Label).Tag
         If SelectIdx <> n Then
             If SelectIdx >= 0 Then
-                lImegeFile(SelectIdx).BackColor = Color.White
+                lImageFiles(SelectIdx).BackColor = Color.White
             End If
             If n >= 0 Then
-                lImegeFile(n).BackColor = Color.FromArgb(&HFFD0FEFF)
+                lImageFiles(n).BackColor = Color.FromArgb(&HFFD0FEFF)
             End If
             SelectIdx = n
             ' When the caller has already set the flag, only the highlight and SelectIdx change,
@@ -1304,19 +1303,19 @@ Public Class FormPhotoConfig
     Private Sub DispLabel()
         For i = 0 To Imagedata.Count - 1
             If Imagedata(i) IsNot Nothing Then
-                lImegeFile(i).Text = Imagedata(i).FileName
+                lImageFiles(i).Text = Imagedata(i).FileName
                 If Imagedata(i).Enable Then
-                    lImegeFile(i).ForeColor = Color.Black
+                    lImageFiles(i).ForeColor = Color.Black
                 Else
-                    lImegeFile(i).ForeColor = Color.DarkGray
+                    lImageFiles(i).ForeColor = Color.DarkGray
                 End If
             Else
-                lImegeFile(i).Text = ""
+                lImageFiles(i).Text = ""
             End If
         Next i
         ' Labels past the last layer, up to the tenth, are blanked.
         For i = Imagedata.Count To 9
-            lImegeFile(i).Text = ""
+            lImageFiles(i).Text = ""
         Next i
     End Sub
 
