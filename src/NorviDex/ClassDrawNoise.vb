@@ -56,7 +56,7 @@ Public Class ClassDrawNoise
                             Next
                         Next
 
-                    Case -10
+                    Case Degree.DegreeType._Peak
                         For i As Integer = 0 To dxCount - 1
                             For d As Integer = 0 To dyCount - 1
                                 value = dat.MaxPeak(i, d)
@@ -75,7 +75,7 @@ Public Class ClassDrawNoise
                             Next
                         Next
 
-                    Case -20
+                    Case Degree.DegreeType._Total
                         For i As Integer = 0 To dxCount - 1
                             For d As Integer = 0 To dyCount - 1
                                 value = dat.TotalPeak(i, d)
@@ -108,7 +108,7 @@ Public Class ClassDrawNoise
                             Next
                         Next
 
-                    Case -10
+                    Case Degree.DegreeType._Peak
                         For i As Integer = 0 To dxCount - 1
                             For d As Integer = 0 To dyCount - 1
                                 value = ERROR_VALUE
@@ -135,7 +135,7 @@ Public Class ClassDrawNoise
                             Next
                         Next
 
-                    Case -20
+                    Case Degree.DegreeType._Total
                         For i As Integer = 0 To dxCount - 1
                             For d As Integer = 0 To dyCount - 1
                                 value = 0.0
@@ -271,7 +271,7 @@ Public Class ClassDrawNoise
                         Next
                     Next
 
-                Case -10
+                Case Degree.DegreeType._Peak
                     For i As Integer = 0 To dxCount - 1
                         For d As Integer = 0 To dyCount - 1
                             val1 = tra1.MaxPeak(i, d)
@@ -287,7 +287,7 @@ Public Class ClassDrawNoise
                         Next
                     Next
 
-                Case -20
+                Case Degree.DegreeType._Total
                     For i As Integer = 0 To dxCount - 1
                         For d As Integer = 0 To dyCount - 1
                             val1 = tra1.TotalPeak(i, d)
@@ -326,7 +326,7 @@ Public Class ClassDrawNoise
                         Next
                     Next
 
-                Case -10
+                Case Degree.DegreeType._Peak
                     For i As Integer = 0 To dxCount - 1
                         For d As Integer = 0 To dyCount - 1
                             val1 = ERROR_VALUE
@@ -357,7 +357,7 @@ Public Class ClassDrawNoise
                         Next
                     Next
 
-                Case -20
+                Case Degree.DegreeType._Total
                     For i As Integer = 0 To dxCount - 1
                         For d As Integer = 0 To dyCount - 1
                             val1 = 0.0

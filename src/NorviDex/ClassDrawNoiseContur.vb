@@ -94,7 +94,7 @@ Public Class ClassDrawNoiseContur
                             End If
                         Next
                     Next
-                Case = -10 'Max
+                Case Degree.DegreeType._Peak 'Max
                     For j As Integer = 0 To nYCount - 1
                         For i As Integer = 0 To nXCount - 1
                             dData = traceDat.MaxPeak(i, j)
@@ -110,7 +110,7 @@ Public Class ClassDrawNoiseContur
                             End If
                         Next
                     Next
-                Case = -20 'Total
+                Case Degree.DegreeType._Total 'Total
                     For j As Integer = 0 To nYCount - 1
                         For i As Integer = 0 To nXCount - 1
                             dData = traceDat.TotalPeak(i, j)
@@ -145,7 +145,7 @@ Public Class ClassDrawNoiseContur
                             End If
                         Next
                     Next
-                Case = -10 'Max
+                Case Degree.DegreeType._Peak 'Max
                     For j As Integer = 0 To nYCount - 1
                         For i As Integer = 0 To nXCount - 1
                             ' Because the maximum starts from ErrorValue, a cell whose levels are
@@ -173,7 +173,7 @@ Public Class ClassDrawNoiseContur
                             End If
                         Next
                     Next
-                Case = -20 'Total
+                Case Degree.DegreeType._Total 'Total
                     For j As Integer = 0 To nYCount - 1
                         For i As Integer = 0 To nXCount - 1
                             dData = 0
@@ -369,7 +369,7 @@ Public Class ClassDrawNoiseContur
                             End If
                         Next
                     Next
-                Case = -10 'Max
+                Case Degree.DegreeType._Peak 'Max
                     For j As Integer = 0 To nYCount - 1
                         For i As Integer = 0 To nXCount - 1
                             dData1 = traceDat1.MaxPeak(i, j)
@@ -383,7 +383,7 @@ Public Class ClassDrawNoiseContur
                             End If
                         Next
                     Next
-                Case = -20 'Total
+                Case Degree.DegreeType._Total 'Total
                     For j As Integer = 0 To nYCount - 1
                         For i As Integer = 0 To nXCount - 1
                             dData1 = traceDat1.TotalPeak(i, j)
@@ -414,7 +414,7 @@ Public Class ClassDrawNoiseContur
                             End If
                         Next
                     Next
-                Case = -10 'Max
+                Case Degree.DegreeType._Peak 'Max
                     For j As Integer = 0 To nYCount - 1
                         For i As Integer = 0 To nXCount - 1
                             dData1 = ErrorValue
@@ -441,7 +441,7 @@ Public Class ClassDrawNoiseContur
                             End If
                         Next
                     Next
-                Case = -20 'Total
+                Case Degree.DegreeType._Total 'Total
                     For j As Integer = 0 To nYCount - 1
                         For i As Integer = 0 To nXCount - 1
                             dData1 = 0

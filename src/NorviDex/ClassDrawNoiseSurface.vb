@@ -63,7 +63,7 @@ Public Class ClassDrawNoiseSurface
                         Next
                     Next
 
-                Case -10
+                Case Degree.DegreeType._Peak
                     For y = 0 To countY - 1
                         For x = 0 To countX - 1
                             total = drawinData.TraceData.MaxPeak(x, y)
@@ -71,7 +71,7 @@ Public Class ClassDrawNoiseSurface
                         Next
                     Next
 
-                Case -20
+                Case Degree.DegreeType._Total
                     For y = 0 To countY - 1
                         For x = 0 To countX - 1
                             total = drawinData.TraceData.TotalPeak(x, y)
@@ -92,7 +92,7 @@ Public Class ClassDrawNoiseSurface
                         Next
                     Next
 
-                Case -10
+                Case Degree.DegreeType._Peak
                     For y = 0 To countY - 1
                         For x = 0 To countX - 1
                             total = ErrorValue
@@ -109,7 +109,7 @@ Public Class ClassDrawNoiseSurface
                         Next
                     Next
 
-                Case -20
+                Case Degree.DegreeType._Total
                     For y = 0 To countY - 1
                         For x = 0 To countX - 1
                             total = 0.0
@@ -163,7 +163,7 @@ Public Class ClassDrawNoiseSurface
                         Next
                     Next
 
-                Case -10
+                Case Degree.DegreeType._Peak
                     For y = 0 To countY - 1
                         For x = 0 To countX - 1
                             total = drawinData.TraceData.MaxPeak(x, y)
@@ -177,7 +177,7 @@ Public Class ClassDrawNoiseSurface
                         Next
                     Next
 
-                Case -20
+                Case Degree.DegreeType._Total
                     For y = 0 To countY - 1
                         For x = 0 To countX - 1
                             total = drawinData.TraceData.TotalPeak(x, y)
@@ -207,7 +207,7 @@ Public Class ClassDrawNoiseSurface
                         Next
                     Next
 
-                Case -10
+                Case Degree.DegreeType._Peak
                     For y = 0 To countY - 1
                         For x = 0 To countX - 1
                             total = ErrorValue
@@ -230,7 +230,7 @@ Public Class ClassDrawNoiseSurface
                         Next
                     Next
 
-                Case -20
+                Case Degree.DegreeType._Total
                     For y = 0 To countY - 1
                         For x = 0 To countX - 1
                             total = 0.0
@@ -377,7 +377,7 @@ Public Class ClassDrawNoiseSurface
                         Next
                     Next
 
-                Case -10
+                Case Degree.DegreeType._Peak
                     For y = 0 To ySize - 1
                         For x = 0 To xSize - 1
                             total = drawinData.TraceData.MaxPeak(x, y)
@@ -388,7 +388,7 @@ Public Class ClassDrawNoiseSurface
                         Next
                     Next
 
-                Case -20
+                Case Degree.DegreeType._Total
                     For y = 0 To ySize - 1
                         For x = 0 To xSize - 1
                             total = drawinData.TraceData.TotalPeak(x, y)
@@ -412,7 +412,7 @@ Public Class ClassDrawNoiseSurface
                         Next
                     Next
 
-                Case -10
+                Case Degree.DegreeType._Peak
                     For y = 0 To ySize - 1
                         For x = 0 To xSize - 1
                             ' Starts from the smallest Double so the first angle always wins
@@ -425,7 +425,7 @@ Public Class ClassDrawNoiseSurface
                             dataZ((ySize - 1 - y) * xSize + x) = total
                         Next
                     Next
-                Case -20
+                Case Degree.DegreeType._Total
                     For y = 0 To ySize - 1
                         For x = 0 To xSize - 1
 
