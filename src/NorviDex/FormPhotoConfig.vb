@@ -1425,9 +1425,9 @@ Public Class FormPhotoConfig
     Private Function CheckTpClr(P As ImageBaseN.PixelData) As Boolean
         ' Each channel may differ from the key by up to TpDlt, and alpha is ignored. With TpDlt 10
         ' and a key of (200, 200, 200), (205, 195, 210) matches.
-        Return (Math.Abs(TpClr.R - P.R) <= TpDlt) AndAlso
-                (Math.Abs(TpClr.G - P.G) <= TpDlt) AndAlso
-                (Math.Abs(TpClr.B - P.B) <= TpDlt)
+        Return (Math.Abs(CInt(TpClr.R) - P.R) <= TpDlt) AndAlso
+                (Math.Abs(CInt(TpClr.G) - P.G) <= TpDlt) AndAlso
+                (Math.Abs(CInt(TpClr.B) - P.B) <= TpDlt)
     End Function
 
     ' 値計算

@@ -316,7 +316,7 @@ Public Class ImageInfo
 				Dim p As ImageBaseN.PixelData = ImageData_.GetPixelValue(i, j)
 				' Only RGB is compared. Keyed pixels get alpha 0 before the opacity scaling,
 				' so they stay fully transparent at any opacity.
-				If tF AndAlso CInt(System.Math.Abs(cl.R - p.R)) <= tacc AndAlso CInt(System.Math.Abs(cl.G - p.G)) <= tacc AndAlso CInt(System.Math.Abs(cl.B - p.B)) <= tacc Then
+				If tF AndAlso CInt(System.Math.Abs(CInt(cl.R) - p.R)) <= tacc AndAlso CInt(System.Math.Abs(CInt(cl.G) - p.G)) <= tacc AndAlso CInt(System.Math.Abs(CInt(cl.B) - p.B)) <= tacc Then
 					p.A = CByte(0)
 				End If
 				p.A = CByte(p.A * op)

@@ -150,4 +150,20 @@ Public Class DrawTests
         Assert.True(mid.G > 250 AndAlso mid.R < 5 AndAlso mid.B < 5, mid.ToString())
         Assert.Equal(Color.Lime.ToArgb(), b.MidColor2.ToArgb())
     End Sub
+
+    <Fact>
+    Public Sub PhotoLayerMakesItsKeyColourTransparentAndKeepsOtherColours()
+        Dim png = Path.Combine(Path.GetTempPath(), "KeyRedLayer.png")
+        Using bmp As New Bitmap(2, 1)
+            ' A red a little off the key, as at a shape's edge, is within the default accuracy.
+            bmp.SetPixel(0, 0, Color.FromArgb(230, 20, 20))
+            bmp.SetPixel(1, 0, Color.Lime)
+            bmp.Save(png, Imaging.ImageFormat.Png)
+        End Using
+        Dim layer As New ImageInfo With {.ImageFile = png, .TransparentColor = Color.Red}
+        layer.Calc()
+        Assert.Equal(0, layer.ImageBitmap1.GetPixel(0, 0).A)
+        Assert.Equal(255, layer.ImageBitmap1.GetPixel(1, 0).A)
+        File.Delete(png)
+    End Sub
 End Class
